@@ -1,0 +1,20 @@
+Imports System.Windows
+
+Public Class UserControl_LoadProbeConvertRule
+    Public Sub New()
+
+        ' Dieser Aufruf ist für den Designer erforderlich.
+        InitializeComponent()
+
+        ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
+        Try
+            ' A DataContext of another type throws here and shows a warning; Nothing casts without
+            ' error.
+            Dim _mainWindow_ViewModel As MainWindow_ViewModel = CType(Me.DataContext, MainWindow_ViewModel)
+
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Language.GetStr(28)(Language.CurrentLanguage), Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Warning)
+        End Try
+    End Sub
+
+End Class
