@@ -8,6 +8,9 @@ Imports PCDMIS_RenameTool.ViewModel
 <System.AttributeUsage(System.AttributeTargets.Property)>
 Public Class LocCategory
     Inherits System.ComponentModel.CategoryAttribute
+    Public Sub New(ByVal sCatkey As String)
+        MyBase.New(sCatkey)
+    End Sub
     ''' <summary>
     ''' The framework calls this when the category is first read, passing the category key.
     ''' </summary>

@@ -5,7 +5,7 @@ Public Class Converter_RenameTypeReplace_ToVisibility
     Implements IValueConverter
 
     ''' <summary>
-    ''' Shows the replace options only when the value equals RenameType.REPLACE. Every other rename
+    ''' Shows the replace options only when the value equals ENUM_RENAME_TYPE.Replace. Every other rename
     ''' type collapses them, and a value that cannot convert to Integer also leaves them collapsed.
     ''' </summary>
     Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
@@ -14,7 +14,7 @@ Public Class Converter_RenameTypeReplace_ToVisibility
 
 
             Select Case CType(value, Integer)
-                Case Controls.RenameType.REPLACE
+                Case BussinessData.ENUM_RENAME_TYPE.Replace
                     L_Visibility = Visibility.Visible
                 Case Else
             End Select

@@ -88,6 +88,11 @@ Module Localization
 
 
         ''' <summary>
+        ''' Put after a caption that a value follows.
+        ''' </summary>
+        Public ReadOnly Property MachineSeparator As String = ":"
+
+        ''' <summary>
         ''' Looks up one key in the file for the given language and returns the value of the first
         ''' entry whose key matches. It returns "" when no key matches. An entry stored as "" gives
         ''' the same result, so a missing key and an empty text cannot be told apart. The file is

@@ -5,6 +5,23 @@ Module Module_MergeWorkspaceWithFileystem
 
     Dim i_VM_Workspace
 
+    ''' <summary>
+    ''' Writes the rule chosen in the conflict dialog into its file in the file system and puts it
+    ''' into every configuration that holds a rule of its name, keeping each one's target command.
+    ''' </summary>
+    Public Sub UseThisConvertIDRuleInFilesystemAndWorkspace(ByRef VM_Workspace As ViewModel.ViewModel_WorkSpace)
+        Try
+            i_VM_Workspace = VM_Workspace
+            Dim rule As BussinessData.Class_ConvertRuleID = VM_Workspace.CurrentConvertRule
+            If rule Is Nothing Then Exit Try
+            rule.XMLSerialize(VM_Workspace.VM_FileSystem.DI_Rules.FullName & rule.Name & PCDrenameConstants.FileExtension_XML)
+            VM_Workspace.RenameConfigs.Update_ConvertIDRules(rule)
+            VM_Workspace.Update_VM_RenameConfigurations(New ViewModel.ViewModel_ConvertRuleID(rule, VM_Workspace))
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, VM_Workspace.Localize.Header.Error, MessageBoxButton.OK, MessageBoxImage.Exclamation)
+        End Try
+    End Sub
+
 
     ''' <summary>
     ''' Shows a modal warning dialog with two command buttons over Window_SelectConvertRuleID and

@@ -45,7 +45,8 @@ Module Module_UpdateXMLStorage
                     CurrentConfiguration.XMLSerialize(_CurrentRenameConfigurationFileSystemPath)
                 Else
                     Dim _ConfigInFilesystem As BussinessData.Class_Konfiguration = BussinessData.Class_Konfiguration.XmlDeserialize(FI_ConfigInDefaultWorkSpace.FullName)
-                    Dim VM_CompareCurrentConfiguration As New ViewModel.ViewModel_CompareTwoConfigurations(CurrentConfiguration, _ConfigInFilesystem)
+                    Dim VM_CompareCurrentConfiguration As New ViewModel.ViewModel_CompareTwoConfigurations()
+                    VM_CompareCurrentConfiguration.Compare_TwoConfigurations(CurrentConfiguration, _ConfigInFilesystem)
                 End If
 
                 '***************************************

@@ -29,7 +29,7 @@ Public Class UserControl_EditConfiguration
         Catch ex As Exception
             ' The caption uses a fixed resource, not Localize, so it still appears when loading
             ' Localize failed.
-            MessageBox.Show(ex.Message, My.Resources.English_Common_ERROR, OK, Exclamation)
+            MessageBox.Show(ex.Message, My.Resources.English_Common_ERROR, MessageBoxButton.OK, Exclamation)
         End Try
     End Sub
 End Class

@@ -10,10 +10,10 @@ Public Class UserControl_LoadProbeConvertRule
         Try
             ' A DataContext of another type throws here and shows a warning; Nothing casts without
             ' error.
-            Dim _mainWindow_ViewModel As MainWindow_ViewModel = CType(Me.DataContext, MainWindow_ViewModel)
+            Dim _mainWindow_ViewModel As ViewModel.ViewModel_WorkSpace = CType(Me.DataContext, ViewModel.ViewModel_WorkSpace)
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message, Language.GetStr(28)(Language.CurrentLanguage), Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Warning)
+            MessageBox.Show(ex.Message, LoadStringResource(28), Windows.MessageBoxButton.OK, Windows.MessageBoxImage.Warning)
         End Try
     End Sub
 

@@ -59,6 +59,13 @@ Partial Public Class Class_ConvertRuleProbeName
         End With
     End Sub
 
+    ''' <summary>
+    ''' Makes sure the language resources that the captions are read from exist.
+    ''' </summary>
+    Private Sub pLocUnit()
+        If m_Res Is Nothing Then m_Res = New Localization.StringRes
+    End Sub
+
     Public Property OriginalProbeName As String
         Get
             Return _OriginalProbeName

@@ -50,8 +50,8 @@ Public Class Class_Konfigurations
     ''' <summary>
     ''' Returns Nothing, after the message, when the file content cannot be deserialized.
     ''' </summary>
-    Public Shared Function XmlDeserialize(Dateiname As String) As ObservableCollection(Of Class_Konfiguration)
-        Dim myDeserialObject As ObservableCollection(Of Class_Konfiguration) = Nothing
+    Public Shared Function XmlDeserialize(Dateiname As String) As Class_Konfigurations
+        Dim myDeserialObject As Class_Konfigurations = Nothing
         Dim loc_xmlSerializer As New System.Xml.Serialization.XmlSerializer(GetType(Class_Konfigurations))
         Dim loc_StreamReader As New System.IO.StreamReader(Dateiname)
         Try

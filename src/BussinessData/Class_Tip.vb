@@ -61,5 +61,22 @@ Public Class Class_Tip
         _T = -999
     End Sub
 
+    ''' <summary>
+    ''' Reads a PC-DMIS tip ID such as T1A90B-180 or T3A45B90C0: the tip number after T and the
+    ''' angles after A, B and C. A part that cannot be read keeps -999.
+    ''' </summary>
+    Public Sub New(ByVal TipID As String)
+        Me.New()
+        _ID = TipID
+        If TipID Is Nothing Then Return
+        Dim m = Text.RegularExpressions.Regex.Match(TipID.Trim(), "^T(?<T>-?\d+)A(?<A>-?\d+(\.\d+)?)B(?<B>-?\d+(\.\d+)?)(C(?<C>-?\d+(\.\d+)?))?$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+        If Not m.Success Then Return
+        Dim inv = Globalization.CultureInfo.InvariantCulture
+        _T = Integer.Parse(m.Groups("T").Value, inv)
+        _A = Double.Parse(m.Groups("A").Value, inv)
+        _B = Double.Parse(m.Groups("B").Value, inv)
+        If m.Groups("C").Success Then _C = Double.Parse(m.Groups("C").Value, inv)
+    End Sub
+
 End Class
 End Namespace

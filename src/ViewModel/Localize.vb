@@ -169,6 +169,45 @@ Namespace ViewModel
             End Get
         End Property
 
+        ReadOnly Property [Error] As Localize_Error
+            Get
+                Return New Localize_Error(_Language)
+            End Get
+        End Property
+
+        ReadOnly Property Action_SaveAs As String
+            Get
+                Return m_Res.Read_ResX(_Language, "Action_SaveAs")
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The culture of the selected language: German for "de", else English.
+        ''' </summary>
+        ReadOnly Property CultureInfo As Globalization.CultureInfo
+            Get
+                Return New Globalization.CultureInfo(If(_Language = "de", "de-DE", "en-GB"))
+            End Get
+        End Property
+
+        ReadOnly Property WorkSpce_MB_LoadConfigurationError_Title As String
+            Get
+                Return m_Res.Read_ResX(_Language, "WorkSpce_MB_LoadConfigurationError_Title")
+            End Get
+        End Property
+
+        ReadOnly Property CnvRle_MB_ReadConvertRuleErrorMessage_Tittle As String
+            Get
+                Return m_Res.Read_ResX(_Language, "CnvRle_MB_ReadConvertRuleErrorMessage_Tittle")
+            End Get
+        End Property
+
+        ReadOnly Property CnvRle_MB_EditConvertRuleErrorMessage_Tittle As String
+            Get
+                Return m_Res.Read_ResX(_Language, "CnvRle_MB_EditConvertRuleErrorMessage_Tittle")
+            End Get
+        End Property
+
 #End Region
 
     End Class

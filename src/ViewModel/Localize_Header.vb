@@ -128,6 +128,36 @@ Public Class Localize_Header
         End Get
     End Property
 
+    Public ReadOnly Property [Error] As String
+        Get
+            [Error] = m_Res.Read_ResX(i_Language, "Error")
+        End Get
+    End Property
+
+    Public ReadOnly Property CodeConfiguration As String
+        Get
+            CodeConfiguration = m_Res.Read_ResX(i_Language, "CodeConfiguration")
+        End Get
+    End Property
+
+    Public ReadOnly Property SecuritySuppressMessage As String
+        Get
+            SecuritySuppressMessage = m_Res.Read_ResX(i_Language, "SecuritySuppressMessage")
+        End Get
+    End Property
+
+    Public ReadOnly Property UnbekannterFehler As String
+        Get
+            UnbekannterFehler = m_Res.Read_ResX(i_Language, "UnbekannterFehler")
+        End Get
+    End Property
+
+    Public ReadOnly Property FehlerBeimSuchenDesNamens As String
+        Get
+            FehlerBeimSuchenDesNamens = m_Res.Read_ResX(i_Language, "FehlerBeimSuchenDesNamens")
+        End Get
+    End Property
+
 #End Region
 
 End Class

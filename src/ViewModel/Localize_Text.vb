@@ -123,6 +123,21 @@ Namespace ViewModel
         Public ReadOnly Property ListBoxItem_MirrorMachineIn_Y As String
         <Browsable(False)>
         Public ReadOnly Property ListBoxItem_MirrorMachineIn_Z As String
+        Public ReadOnly Property TextBox_MessageBox_Attention As String
+            Get
+                Return m_Res.Read_ResX(i_Language, "TextBox_MessageBox_Attention")
+            End Get
+        End Property
+        Public ReadOnly Property TitleWindow_SelectReferencePartProgram As String
+            Get
+                Return m_Res.Read_ResX(i_Language, "TitleWindow_SelectReferencePartProgram")
+            End Get
+        End Property
+        Public ReadOnly Property Description_PCDMIS_Needed_PartProgramFiles As String
+            Get
+                Return m_Res.Read_ResX(i_Language, "Description_PCDMIS_Needed_PartProgramFiles")
+            End Get
+        End Property
 
 #End Region
 

@@ -65,7 +65,7 @@ Namespace ViewModel
                 Update_ChangeStatus()
             Catch ex As Exception
                 Dim message As String = ex.Message
-                MessageBox.Show(message, App.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 
@@ -85,7 +85,7 @@ Namespace ViewModel
                 Update_ChangeStatus = True
             Catch ex As Exception
                 Dim message As String = ex.Message
-                MessageBox.Show(message, App.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 
@@ -147,7 +147,7 @@ Namespace ViewModel
                 End If
             Catch ex As Exception
                 Dim message As String = ex.Message
-                MessageBox.Show(message, App.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
     End Class
@@ -157,6 +157,18 @@ Namespace ViewModel
     ''' </summary>
     Public Class ViewModel_StatusBar
         Inherits ViewModel_Base
+
+        ''' <summary>
+        ''' Creates the parts the conversion writes into, at a scale of 100 %.
+        ''' </summary>
+        Public Sub New()
+            _ScaleTransform = New System.Windows.Media.ScaleTransform(1, 1)
+            _SliderValue = 100
+            _ProgressBar = New ViewModel_ProgressBarProperties
+            _TextBox_MainActivity = New ViewModel_TextBoxProperties
+            _TextBox_Timer = New ViewModel_TextBoxProperties
+            _TextBlock_Progress = New ViewModel_TextBoxProperties
+        End Sub
 
         <Browsable(False)>
         <DebuggerBrowsable(DebuggerBrowsableState.Never)>
@@ -274,7 +286,7 @@ Namespace ViewModel
 
             Catch ex As Exception
                 Dim message As String = ex.Message
-                MessageBox.Show(message, App.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 

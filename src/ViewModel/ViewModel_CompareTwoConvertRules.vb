@@ -21,6 +21,18 @@ Namespace ViewModel
         Private _IsDifferenceFound As Boolean
         Private _IsConvertRulesFeatureCountChange As Boolean
         Private _IsSearchPatternChange As Boolean
+
+        ''' <summary>
+        ''' Compares the two rules at once, so IsDifferenceFound is valid after construction.
+        ''' </summary>
+        Public Sub New(ByVal ConvertRuleOne As BussinessData.Class_ConvertRuleID, ByVal ConvertRuleTwo As BussinessData.Class_ConvertRuleID, ByVal VM_TheWorkspace As ViewModel_WorkSpace)
+            _ConvertRuleOne = ConvertRuleOne
+            _ConvertRuleTwo = ConvertRuleTwo
+            _VM_ConvertRuleOne = New ViewModel_ConvertRuleID(ConvertRuleOne, VM_TheWorkspace)
+            _VM_ConvertRuleTwo = New ViewModel_ConvertRuleID(ConvertRuleTwo, VM_TheWorkspace)
+            IsConfigOneEqualConfigTwo(ConvertRuleOne, ConvertRuleTwo)
+            Update_ChangeStatus()
+        End Sub
 #End Region
 
 #Region "Property Defintion"

@@ -17,6 +17,15 @@ Partial Public Class ViewModel_ConvertRuleID
     Implements ICloneable
 
     ''' <summary>
+    ''' Wraps the rule (not a copy) for the workspace, with its letter pairs as view models.
+    ''' </summary>
+    Public Sub New(ByVal ConvertRule As Class_ConvertRuleID, ByVal VM_TheWorkspace As ViewModel_WorkSpace)
+        _ConvertRuleForID = ConvertRule
+        _VM_Workspace = VM_TheWorkspace
+        _LetterPairs = New ViewModel_LetterPairs(ConvertRule.LetterPairs, VM_TheWorkspace)
+    End Sub
+
+    ''' <summary>
     ''' View model for one ID rename rule, wrapping the model ConvertRuleForID.
     ''' OriginalConvertRuleForID is held in a separate property and is not touched by the
     ''' pass-through setters.
@@ -547,6 +556,14 @@ Partial Public Class ViewModel_ConvertRuleID
 #End Region
 
 
+    Private _Command_AddLetterPair As RelayCommand
+    Private _Command_RemoveLetterPair As RelayCommand
+    Private _Command_CopyLetterPair As RelayCommand
+    Private _Command_AddTestID As RelayCommand
+    Private _Command_RemoveTestID As RelayCommand
+    Private _Command_CopyTestID As RelayCommand
+    Private _Command_ProcessTestID As RelayCommand
+    Private _Command_DoubleClickConvertRuleID As RelayCommand
     ''' <summary>
     ''' Each command is created once on first access and then reused, so every binding gets the same
     ''' RelayCommand instance.

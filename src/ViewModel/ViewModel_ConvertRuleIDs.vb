@@ -1,6 +1,6 @@
 Option Strict On
 
-Imports MTObservableCollection.MTObservableCollection
+Imports MTObservableCollection
 Imports System.IO
 Imports System.Windows
 Imports System.Windows.Media

@@ -16,6 +16,14 @@ Namespace ViewModel
         Implements INotifyPropertyChanged
         Implements ICloneable
 
+        ''' <summary>
+        ''' Wraps the tip rule (not a copy) for the workspace.
+        ''' </summary>
+        Public Sub New(ByVal ConvertRule As Class_ConvertRuleTip, ByVal VM_TheWorkspace As ViewModel_WorkSpace)
+            _ConvertRuleTip = ConvertRule
+            _VM_Workspace = VM_TheWorkspace
+        End Sub
+
 #Region "Members"
         Protected _SelectedTipNumberPair As TipNumberPairs
         Protected _SelectedTipNumberPairs As ObservableCollection(Of TipNumberPairs)

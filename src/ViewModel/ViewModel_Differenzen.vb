@@ -13,6 +13,10 @@ Partial Public Class ViewModel_Differenzen
     Private _Window_DifferenteConvertRules As Window_DifferenteConvertRules
     Private _FI_RenamedConvRule As FileInfo
 
+    Public Sub New(ByVal VM_TheWorkspace As ViewModel_WorkSpace)
+        _VM_Workspace = VM_TheWorkspace
+    End Sub
+
 #Region "Klassen"
     Public Property VM_DifferenteConvertRules As MTObservableCollection(Of ViewModel_ConvertRuleID)
         Get
@@ -65,6 +69,9 @@ Partial Public Class ViewModel_Differenzen
 #End Region
 
 #Region "Commands"
+    Private _CommandKeepIDConvertRuleFromFilesystem As RelayCommand
+    Private _CommandKeepIDConvertRuleFromWorkspace As RelayCommand
+    Private _CommandRenameIDConvertRuleFromWorkspace As RelayCommand
     Public ReadOnly Property CommandKeepIDConvertRuleFromFilesystem As RelayCommand
         Get
             ' The command is created once on first access and then reused, so all bindings share

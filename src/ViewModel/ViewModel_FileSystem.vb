@@ -8,6 +8,16 @@ Public Class ViewModel_FileSystem
 #Region "Properties"
     Public Property VM_Workspace As ViewModel_WorkSpace
 
+    Public Sub New(ByVal VM_TheWorkspace As ViewModel_WorkSpace)
+        VM_Workspace = VM_TheWorkspace
+    End Sub
+
+    Public ReadOnly Property Localize As Localize
+        Get
+            Return VM_Workspace.Localize
+        End Get
+    End Property
+
     ''' <summary>
     ''' Defines the foldername for the Workspace element - for multiuser support
     '''</summary>

@@ -442,6 +442,9 @@ Namespace ViewModel
 #Region "WorkingDirectory Commands!"
 
 
+        Private _Command_MirrorSetup_Cancel As RelayCommand
+        Private _Command_MirrorSetup_Ok As RelayCommand
+        Private _Command_MirrorSetup_SelectReferencePP As RelayCommand
         ''' <summary>
         ''' Created on first access and cached. CanExecute is always True.
         ''' </summary>

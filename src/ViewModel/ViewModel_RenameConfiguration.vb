@@ -15,6 +15,21 @@ Partial Public Class ViewModel_RenameConfiguration
     Private _RenameConfiguration As BO.Class_Konfiguration
     Private _VM_Workspace As ViewModel_WorkSpace
 
+    ''' <summary>
+    ''' An empty item with no configuration behind it.
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
+    ''' <summary>
+    ''' Wraps the configuration (not a copy) for the workspace; XmlFile is the configuration's
+    ''' file in the file system, or Nothing.
+    ''' </summary>
+    Public Sub New(ByVal RenameConfiguration As BO.Class_Konfiguration, ByVal VM_TheWorkspace As ViewModel_WorkSpace, ByVal XmlFile As FileInfo)
+        Create_FromRenameConfiguration(RenameConfiguration, VM_TheWorkspace)
+        _XmlFileInWorkspace = XmlFile
+    End Sub
+
 #Region "Properties of ViewModel_RenameConfiguration"
     Public Property VM_Workspace() As ViewModel_WorkSpace
         Get
@@ -562,6 +577,7 @@ Partial Public Class ViewModel_RenameConfiguration
 
     End Function
 
+    Private _Command_DoubleClickConfiguration As RelayCommand
     <Browsable(False)>
     Public ReadOnly Property Command_DoubleClickListBoxItem As RelayCommand
         Get

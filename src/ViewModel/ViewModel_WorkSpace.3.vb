@@ -127,7 +127,7 @@ Namespace ViewModel
                 ' Each command is created once, on first access, so all bindings share one
                 ' instance.
                 If _Command_SelectPartProgram Is Nothing Then
-                    _Command_SelectPartProgram = New RelayCommand(AddressOf OnClickExecuteSelectPartProgram, AddressOf OnClickCanExecuteSelectPartProgram)
+                    _Command_SelectPartProgram = New RelayCommand(AddressOf ExecuteSelectPartProgram, Function() True)
                 End If
                 Return _Command_SelectPartProgram
             End Get
@@ -279,7 +279,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_OpenFolder As RelayCommand
             Get
                 If _Command_OpenFolder Is Nothing Then
-                    _Command_OpenFolder = New RelayCommand(AddressOf OnClickExecuteOpenFolder, AddressOf OnClickCanExecuteOpenFolder)
+                    _Command_OpenFolder = New RelayCommand(Sub() ExecuteOpenLogDirectory(Nothing), Function() True)
                 End If
                 Return _Command_OpenFolder
             End Get
@@ -290,7 +290,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_OpenWorkspace As RelayCommand
             Get
                 If _Command_OpenWorkspace Is Nothing Then
-                    _Command_OpenWorkspace = New RelayCommand(AddressOf OnClickExecuteOpenWorkspace, AddressOf OnClickCanExecuteOpenWorkspace)
+                    _Command_OpenWorkspace = New RelayCommand(AddressOf ExecuteOpenWorkspace, Function() True)
                 End If
                 Return _Command_OpenWorkspace
             End Get
@@ -299,7 +299,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_NewWorkspace As RelayCommand
             Get
                 If _Command_NewWorkspace Is Nothing Then
-                    _Command_NewWorkspace = New RelayCommand(AddressOf OnClickExecuteNewWorkspace, AddressOf OnClickCanExecuteNewWorkspace)
+                    _Command_NewWorkspace = New RelayCommand(AddressOf ExecuteNewWorkspace, Function() True)
                 End If
                 Return _Command_NewWorkspace
             End Get
@@ -308,7 +308,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_SaveWorkspace As RelayCommand
             Get
                 If _Command_SaveWorkspace Is Nothing Then
-                    _Command_SaveWorkspace = New RelayCommand(AddressOf OnClickExecuteSaveWorkspace, AddressOf OnClickCanExecuteSaveWorkspace)
+                    _Command_SaveWorkspace = New RelayCommand(AddressOf ExecuteSaveWorkspace, Function() True)
                 End If
                 Return _Command_SaveWorkspace
             End Get
@@ -320,7 +320,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_SaveAsWorkspace As RelayCommand
             Get
                 If _Command_SaveAsWorkspace Is Nothing Then
-                    _Command_SaveAsWorkspace = New RelayCommand(AddressOf OnClickExecuteSaveAsWorkspace, AddressOf OnClickCanExecuteSaveAsWorkspace)
+                    _Command_SaveAsWorkspace = New RelayCommand(AddressOf ExecuteSaveWorkspaceAs, Function() True)
                 End If
                 Return _Command_SaveAsWorkspace
             End Get
@@ -332,7 +332,7 @@ Namespace ViewModel
         Public ReadOnly Property CloseWorkspaceCommand() As RelayCommand
             Get
                 If _CloseWorkspaceCommand Is Nothing Then
-                    _CloseWorkspaceCommand = New RelayCommand(AddressOf OnClickExecuteCloseWorkspace, AddressOf OnClickCanExecuteCloseWorkspace)
+                    _CloseWorkspaceCommand = New RelayCommand(AddressOf ExecuteExit, Function() True)
                 End If
                 Return _CloseWorkspaceCommand
             End Get
@@ -419,7 +419,7 @@ Namespace ViewModel
         Public ReadOnly Property Command_Test As RelayCommand
             Get
                 If _Command_Test Is Nothing Then
-                    _Command_Test = New RelayCommand(AddressOf OnClickExecute_Test, AddressOf OnClickCanExecute_Test)
+                    _Command_Test = New RelayCommand(AddressOf OnClickExecute_Test, Function() True)
                 End If
                 Return _Command_Test
             End Get

@@ -16,7 +16,7 @@ Partial Class ViewModel_WorkSpace
         Get
             ' Each command is created once, on first read, and can always execute.
             If _Command_ThemeAero Is Nothing Then
-                _Command_ThemeAero = New RelayCommand(AddressOf Command_ThemeAero_Sub, Function(param) True)
+                _Command_ThemeAero = New RelayCommand(AddressOf ExecuteThemeAero, Function() True)
             End If
             Return _Command_ThemeAero
         End Get
@@ -25,7 +25,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeVS2012 As RelayCommand
         Get
             If _Command_ThemeVS2012 Is Nothing Then
-                _Command_ThemeVS2012 = New RelayCommand(AddressOf Command_ThemeVS2012_Sub, Function(param) True)
+                _Command_ThemeVS2012 = New RelayCommand(AddressOf ExecuteThemeVS2010, Function() True)
             End If
             Return _Command_ThemeVS2012
         End Get
@@ -34,7 +34,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeMetro As RelayCommand
         Get
             If _Command_ThemeMetro Is Nothing Then
-                _Command_ThemeMetro = New RelayCommand(AddressOf Command_ThemeMetro_Sub, Function(param) True)
+                _Command_ThemeMetro = New RelayCommand(AddressOf ExecuteThemeMetro, Function() True)
             End If
             Return _Command_ThemeMetro
         End Get
@@ -43,7 +43,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeOffice2007Silver As RelayCommand
         Get
             If _Command_ThemeOffice2007Silver Is Nothing Then
-                _Command_ThemeOffice2007Silver = New RelayCommand(AddressOf Command_ThemeOffice2007Silver_Sub, Function(param) True)
+                _Command_ThemeOffice2007Silver = New RelayCommand(AddressOf ExecuteThemeOffice2007Silver, Function() True)
             End If
             Return _Command_ThemeOffice2007Silver
         End Get
@@ -52,7 +52,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeOffice2007Blue As RelayCommand
         Get
             If _Command_ThemeOffice2007Blue Is Nothing Then
-                _Command_ThemeOffice2007Blue = New RelayCommand(AddressOf Command_ThemeOffice2007Blue_Sub, Function(param) True)
+                _Command_ThemeOffice2007Blue = New RelayCommand(AddressOf ExecuteThemeOffice2007Blue, Function() True)
             End If
             Return _Command_ThemeOffice2007Blue
         End Get
@@ -61,7 +61,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeOffice2007Black As RelayCommand
         Get
             If _Command_ThemeOffice2007Black Is Nothing Then
-                _Command_ThemeOffice2007Black = New RelayCommand(AddressOf Command_ThemeOffice2007Black_Sub, Function(param) True)
+                _Command_ThemeOffice2007Black = New RelayCommand(AddressOf ExecuteThemeOffice2007Black, Function() True)
             End If
             Return _Command_ThemeOffice2007Black
         End Get
@@ -70,7 +70,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_ThemeGeneric As RelayCommand
         Get
             If _Command_ThemeGeneric Is Nothing Then
-                _Command_ThemeGeneric = New RelayCommand(AddressOf Command_ThemeGeneric_Sub, Function(param) True)
+                _Command_ThemeGeneric = New RelayCommand(AddressOf ExecuteThemeGeneric, Function() True)
             End If
             Return _Command_ThemeGeneric
         End Get
@@ -81,7 +81,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_EinrichtenSpiegeln As RelayCommand
         Get
             If _Command_EinrichtenSpiegeln Is Nothing Then
-                _Command_EinrichtenSpiegeln = New RelayCommand(AddressOf Command_EinrichtenSpiegeln_Sub, Function(param) True)
+                _Command_EinrichtenSpiegeln = New RelayCommand(AddressOf ExecuteShowMirror, Function() True)
             End If
             Return _Command_EinrichtenSpiegeln
         End Get
@@ -92,7 +92,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemImExplorerAnzeigen As RelayCommand
         Get
             If _Command_DateisystemImExplorerAnzeigen Is Nothing Then
-                _Command_DateisystemImExplorerAnzeigen = New RelayCommand(AddressOf Command_DateisystemImExplorerAnzeigen_Sub, Function(param) True)
+                _Command_DateisystemImExplorerAnzeigen = New RelayCommand(AddressOf ShowFilesystemInExplorer1, Function() True)
             End If
             Return _Command_DateisystemImExplorerAnzeigen
         End Get
@@ -101,7 +101,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemImport As RelayCommand
         Get
             If _Command_DateisystemImport Is Nothing Then
-                _Command_DateisystemImport = New RelayCommand(AddressOf Command_DateisystemImport_Sub, Function(param) True)
+                _Command_DateisystemImport = New RelayCommand(AddressOf ShowFilesystemInExplorer2, Function() True)
             End If
             Return _Command_DateisystemImport
         End Get
@@ -110,7 +110,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemExport As RelayCommand
         Get
             If _Command_DateisystemExport Is Nothing Then
-                _Command_DateisystemExport = New RelayCommand(AddressOf Command_DateisystemExport_Sub, Function(param) True)
+                _Command_DateisystemExport = New RelayCommand(AddressOf ShowFilesystemInExplorer3, Function() True)
             End If
             Return _Command_DateisystemExport
         End Get
@@ -119,7 +119,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_UseThisConvertIDRuleInFilesystemAndWorkspace As RelayCommand
         Get
             If _Command_UseThisConvertIDRuleInFilesystemAndWorkspace Is Nothing Then
-                _Command_UseThisConvertIDRuleInFilesystemAndWorkspace = New RelayCommand(AddressOf Command_UseThisConvertIDRuleInFilesystemAndWorkspace_Sub, Function(param) True)
+                _Command_UseThisConvertIDRuleInFilesystemAndWorkspace = New RelayCommand(AddressOf UseConvertIDRuleInFilesystemAndWorkspace, Function() True)
             End If
             Return _Command_UseThisConvertIDRuleInFilesystemAndWorkspace
         End Get
@@ -130,7 +130,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_EditConfiguration_Ok As RelayCommand
         Get
             If _Command_EditConfiguration_Ok Is Nothing Then
-                _Command_EditConfiguration_Ok = New RelayCommand(AddressOf Command_EditConfiguration_Ok_Sub, Function(param) True)
+                _Command_EditConfiguration_Ok = New RelayCommand(AddressOf ConfirmEditConfiguration, Function() True)
             End If
             Return _Command_EditConfiguration_Ok
         End Get
@@ -139,7 +139,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_EditConfiguration_Cancel As RelayCommand
         Get
             If _Command_EditConfiguration_Cancel Is Nothing Then
-                _Command_EditConfiguration_Cancel = New RelayCommand(AddressOf Command_EditConfiguration_Cancel_Sub, Function(param) True)
+                _Command_EditConfiguration_Cancel = New RelayCommand(AddressOf CancelEditConfiguration, Function() True)
             End If
             Return _Command_EditConfiguration_Cancel
         End Get
@@ -148,7 +148,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_AssignConfigurationFromFilesystem As RelayCommand
         Get
             If _Command_AssignConfigurationFromFilesystem Is Nothing Then
-                _Command_AssignConfigurationFromFilesystem = New RelayCommand(AddressOf Command_AssignConfigurationFromFilesystem_Sub, Function(param) True)
+                _Command_AssignConfigurationFromFilesystem = New RelayCommand(AddressOf AssignConfigurationsFromLibrary, Function() True)
             End If
             Return _Command_AssignConfigurationFromFilesystem
         End Get
@@ -157,7 +157,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_AssignNewCreatedConfiguration As RelayCommand
         Get
             If _Command_AssignNewCreatedConfiguration Is Nothing Then
-                _Command_AssignNewCreatedConfiguration = New RelayCommand(AddressOf Command_AssignNewCreatedConfiguration_Sub, Function(param) True)
+                _Command_AssignNewCreatedConfiguration = New RelayCommand(AddressOf AddConfiguration, Function() True)
             End If
             Return _Command_AssignNewCreatedConfiguration
         End Get
@@ -166,7 +166,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_RemoveConfiguration As RelayCommand
         Get
             If _Command_RemoveConfiguration Is Nothing Then
-                _Command_RemoveConfiguration = New RelayCommand(AddressOf Command_RemoveConfiguration_Sub, Function(param) True)
+                _Command_RemoveConfiguration = New RelayCommand(AddressOf RemoveConfiguration, Function() True)
             End If
             Return _Command_RemoveConfiguration
         End Get
@@ -175,7 +175,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_CopyConfiguration As RelayCommand
         Get
             If _Command_CopyConfiguration Is Nothing Then
-                _Command_CopyConfiguration = New RelayCommand(AddressOf Command_CopyConfiguration_Sub, Function(param) True)
+                _Command_CopyConfiguration = New RelayCommand(AddressOf Command_CopyConfiguration_Sub, Function() True)
             End If
             Return _Command_CopyConfiguration
         End Get
@@ -205,7 +205,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_EditConfiguration As RelayCommand
         Get
             If _Command_EditConfiguration Is Nothing Then
-                _Command_EditConfiguration = New RelayCommand(AddressOf Command_EditConfiguration_Sub, Function(param) True)
+                _Command_EditConfiguration = New RelayCommand(AddressOf Command_EditConfiguration_Sub, Function() True)
             End If
             Return _Command_EditConfiguration
         End Get

@@ -369,6 +369,10 @@ Namespace ViewModel
             ExecuteAdditionalCommand()
         End Sub
 
+        Private Sub ExecuteAdditionalCommand()
+            Trace.WriteLine("ExecuteAdditionalCommand " & Helper_NS.DateHelper.GetTime())
+        End Sub
+
 #End Region
 
 #End Region

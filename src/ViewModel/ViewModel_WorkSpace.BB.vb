@@ -6,18 +6,14 @@ Namespace ViewModel
     Partial Public Class ViewModel_WorkSpace
         Inherits ViewModel_Base
 
-#Region "Eigenschaften"
-
-        <System.ComponentModel.Browsable(False)>
-        Protected _RenameConfigs As Class_Konfigurations
-
-        <System.Diagnostics.DebuggerBrowsable(System.Diagnostics.DebuggerBrowsableState.Never)>
-        <System.ComponentModel.Browsable(False)>
-        Protected _VM_RenameConfigurations As ViewModel_RenameConfigurations
-
-#End Region
-
 #Region "Worksapce-Einstellungen: BusinessData"
+
+        ''' <summary>
+        ''' Writes one line into the log.
+        ''' </summary>
+        Private Sub LogMessage_AppendLine(ByVal sMessage As String)
+            Trace.WriteLine(sMessage & " " & Helper_NS.DateHelper.GetTime())
+        End Sub
 
         ''' <summary>
         ''' Gibt die XML-Datei zurück, welche beim starten der Anwendung geladen wird.

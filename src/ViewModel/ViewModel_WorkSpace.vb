@@ -31,7 +31,7 @@ Imports PCDMIS_RenameTool.BussinessData.Class_WorkspaceSettings
 Namespace ViewModel
 <Serializable()>
 Partial Public Class ViewModel_WorkSpace
-    Inherits Helper.ViewModel_Base
+    Inherits ViewModel_Base
 
     Public _WorkspaceSettings As Class_WorkspaceSettings
     Private _sDefaultXMLConfigFile As String
@@ -127,12 +127,56 @@ Partial Public Class ViewModel_WorkSpace
 #Region "Commands"
     Private _closingCommand As RelayCommand(Of System.ComponentModel.CancelEventArgs)
     Private _loadedCommand As RelayCommand(Of RoutedEventArgs)
+    Private _Command_SelectPartProgram As RelayCommand
+    Private _SaveCommand As RelayCommand
+    Private _SaveAsCommand As RelayCommand
+    Private _NewConfigLibraryCommand As RelayCommand
+    Private _Command_OpenFolder As RelayCommand
+    Private _Command_OpenWorkspace As RelayCommand
+    Private _Command_NewWorkspace As RelayCommand
+    Private _Command_SaveWorkspace As RelayCommand
+    Private _Command_SaveAsWorkspace As RelayCommand
+    Private _CloseWorkspaceCommand As RelayCommand
+    Private _Command_LanguageGerman As RelayCommand
+    Private _Command_LanguageEnglish As RelayCommand
+    Private _Command_ProcessPartProgram As RelayCommand
+    Private _Command_Test As RelayCommand
+    Private _Command_ThemeAero As RelayCommand
+    Private _Command_ThemeVS2012 As RelayCommand
+    Private _Command_ThemeMetro As RelayCommand
+    Private _Command_ThemeOffice2007Silver As RelayCommand
+    Private _Command_ThemeOffice2007Blue As RelayCommand
+    Private _Command_ThemeOffice2007Black As RelayCommand
+    Private _Command_ThemeGeneric As RelayCommand
+    Private _Command_EinrichtenSpiegeln As RelayCommand
+    Private _Command_DateisystemImExplorerAnzeigen As RelayCommand
+    Private _Command_DateisystemImport As RelayCommand
+    Private _Command_DateisystemExport As RelayCommand
+    Private _Command_UseThisConvertIDRuleInFilesystemAndWorkspace As RelayCommand
+    Private _Command_EditConfiguration_Ok As RelayCommand
+    Private _Command_EditConfiguration_Cancel As RelayCommand
+    Private _Command_AssignConfigurationFromFilesystem As RelayCommand
+    Private _Command_AssignNewCreatedConfiguration As RelayCommand
+    Private _Command_RemoveConfiguration As RelayCommand
+    Private _Command_CopyConfiguration As RelayCommand
+    Private _Command_EditConfiguration As RelayCommand
 #End Region
 
     ''' <summary>
     ''' Shared access to the instance stored in _Workspace, which is Nothing until that field is
     ''' assigned.
     ''' </summary>
+    ''' <summary>
+    ''' Built once by the ViewModelLocator; becomes the shared Workspace and is initialized before
+    ''' the main window reads it.
+    ''' </summary>
+    Public Sub New()
+        _files = New ObservableCollection(Of ViewModel_RenameConfiguration)
+        _Anchorables = New MTObservableCollection(Of Object)
+        _Workspace = Me
+        InitializeWorkspace()
+    End Sub
+
     Public Shared ReadOnly Property Workspace As ViewModel_WorkSpace
         Get
             Return _Workspace

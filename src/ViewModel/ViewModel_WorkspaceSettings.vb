@@ -21,6 +21,11 @@ Public Class ViewModel_WorkspaceSettings
 
     End Sub
 
+    Public Sub New(ByVal WorkspaceSettings As BussinessData.Class_WorkspaceSettings, ByVal VM_TheWorkspace As ViewModel.ViewModel_WorkSpace)
+        _WorkspaceSettings = WorkspaceSettings
+        VM_WorkSpace = VM_TheWorkspace
+    End Sub
+
 
 #End Region 'Constructor
 
