@@ -337,7 +337,7 @@ Namespace ViewModel
 
                 ' Any other language value leaves both language flags unchanged.
                 Select Case My.Settings.SelectedLanguage
-                    Case "en"
+                    Case "gb"
                         IsEnglishSeleted = True
                     Case "de"
                         IsGermanSelected = True

@@ -95,8 +95,14 @@ Namespace ViewModel
 
             Try
 
+                ' A copy started by RestartTheApplication may still see the old one shutting
+                ' down, so it skips the check once.
+                If My.Settings.IsRestartAfterShutdown Then
+                    My.Settings.IsRestartAfterShutdown = False
+                    My.Settings.Save()
+
                 'Anwendung soll prüfen, ob sie bereits irgendwo im Rechner läuft
-                If System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Count > 1 Then
+                ElseIf System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Count > 1 Then
 
                     'PCDTools soll stehts nur einmal auf dem Rechner laufen
                     ShutDownRequested = True
@@ -359,7 +365,7 @@ Namespace ViewModel
 
             ' The language is saved to the settings before the restart so that the restarted
             ' application starts with it.
-            My.Settings.SelectedLanguage = "DE"
+            My.Settings.SelectedLanguage = "de"
 
             My.Settings.Save()
 
@@ -386,7 +392,7 @@ Namespace ViewModel
 
             Console.Write(My.Resources.ExecutingCloseApplicationCommand + Helper_NS.DateHelper.GetTime())
 
-            My.Settings.SelectedLanguage = "EN"
+            My.Settings.SelectedLanguage = "gb"
 
             My.Settings.Save()
 

@@ -283,8 +283,10 @@ Partial Class ViewModel_WorkSpace
             ' down.
             ShutDownRequested = True
             ' The new instance is started before the current one exits, so both run for a short
-            ' time. If Save or this call throws, the catch skips the shutdown and the application
-            ' keeps running.
+            ' time; the flag tells the new one not to close itself for that. If Save or this call
+            ' throws, the catch skips the shutdown and the application keeps running.
+            My.Settings.IsRestartAfterShutdown = True
+            My.Settings.Save()
             Process.Start(Application.ResourceAssembly.Location)
             Application.Current.Shutdown()
         Catch ex As Exception

@@ -65,9 +65,9 @@ Namespace ViewModel
                     ' nothing.
                     If assignWindow.ShowDialog() = True Then
                         Workspace.Get_DefaultXMLConfigFile()
-                        ' Only library entries marked in the dialog are appended to the workspace
+                        ' Only the entries marked in the dialog are appended to the workspace
                         ' list.
-                        For Each configuration As ViewModel_RenameConfiguration In ViewModel_RenameConfigurationLibrary
+                        For Each configuration As ViewModel_RenameConfiguration In VM_AvailableRenameConfigurations
                             If configuration.IsMarkedToAddIt Then
                                 VM_RenameConfigurations.Add(configuration)
                             End If
