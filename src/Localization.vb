@@ -155,8 +155,23 @@ Module Localization
                         resXWriter.AddResource("ID_txt_Resource_02", "")
                         resXWriter.AddResource("ID_txt_Resource_03", "")
                         resXWriter.AddResource("ID_txt_Resource_04", "")
-                        resXWriter.AddResource("ID_txt_Resource_05", "")
-                        resXWriter.AddResource("ID_txt_Resource_06", "")
+                        ' The vbCrLf breaks and the trailing blank line are stored as part of the
+                        ' value. Read_ResX returns them unchanged, so the message keeps this line
+                        ' layout.
+                        resXWriter.AddResource("ID_txt_Resource_05", "Sicher, dass Sie das Programm jetzt beenden willen" & vbCrLf & _
+                                                      " " & vbCrLf & _
+                                                      "Diese Nachricht kann als Vorlage nicht geändert werden. " & vbCrLf & _
+                                                      "Ändern Sie diese im nachtäglichen Dialog." & vbCrLf & _
+                                                      " " & vbCrLf)
+                        ' This is composite format text with four placeholders, {0} to {3}. The
+                        ' caller has to pass four arguments to String.Format, or it throws
+                        ' FormatException. Any literal braces added to this text must be doubled.
+                        resXWriter.AddResource("ID_txt_Resource_06", "Benennung mit fehlerhaften Namen. " & vbCrLf & _
+                                                      "Neue Benennung auf PCD-Datei" & vbCrLf & _
+                                                      "Machine: {0}" & vbCrLf & _
+                                                      "ProbeScheme: {1}" & vbCrLf & _
+                                                      "Tip: {2}" & vbCrLf & _
+                                                      "Workspace: {3}" & vbCrLf)
                         resXWriter.AddResource("ID_txt_Resource_07", "")
                         resXWriter.AddResource("ID_txt_Resource_08", "")
                         resXWriter.AddResource("ID_txt_Resource_09", "")
@@ -171,8 +186,9 @@ Module Localization
                         resXWriter.AddResource("ID_txt_Resource_16", "")
                         resXWriter.AddResource("ID_txt_Resource_17", "")
                         resXWriter.AddResource("ID_txt_Resource_18", "")
-                        resXWriter.AddResource("ID_txt_Resource_19", "Cancel")
-                        resXWriter.AddResource("ID_txt_Resource_20", "")
+                        resXWriter.AddResource("ID_txt_Resource_19", "")
+                        resXWriter.AddResource("ID_txt_Resource_20", "Zurück" & vbCrLf & _
+                                                      "Das Fenster minimieren ohne die Konvertierung zu starten.")
                         resXWriter.AddResource("ID_txt_Resource_21", "Einstellungen")
                         resXWriter.AddResource("ID_txt_Resource_22", "Verfügbare Profile")
                         resXWriter.AddResource("ID_txt_Resource_23", "IO")
@@ -237,23 +253,8 @@ Module Localization
                         resXWriter.AddResource("ID_txt_Resource_02", "")
                         resXWriter.AddResource("ID_txt_Resource_03", "")
                         resXWriter.AddResource("ID_txt_Resource_04", "")
-                        ' The vbCrLf breaks and the trailing blank line are stored as part of the
-                        ' value. Read_ResX returns them unchanged, so the message keeps this line
-                        ' layout.
-                        resXWriter.AddResource("ID_txt_Resource_05", "Sicher, dass Sie das Programm jetzt beenden willen" & vbCrLf & _
-                                                      " " & vbCrLf & _
-                                                      "Diese Nachricht kann als Vorlage nicht geändert werden. " & vbCrLf & _
-                                                      "Ändern Sie diese im nachtäglichen Dialog." & vbCrLf & _
-                                                      " " & vbCrLf)
-                        ' This is composite format text with four placeholders, {0} to {3}. The
-                        ' caller has to pass four arguments to String.Format, or it throws
-                        ' FormatException. Any literal braces added to this text must be doubled.
-                        resXWriter.AddResource("ID_txt_Resource_06", "Benennung mit fehlerhaften Namen. " & vbCrLf & _
-                                                      "Neue Benennung auf PCD-Datei" & vbCrLf & _
-                                                      "Machine: {0}" & vbCrLf & _
-                                                      "ProbeScheme: {1}" & vbCrLf & _
-                                                      "Tip: {2}" & vbCrLf & _
-                                                      "Workspace: {3}" & vbCrLf)
+                        resXWriter.AddResource("ID_txt_Resource_05", "")
+                        resXWriter.AddResource("ID_txt_Resource_06", "")
                         resXWriter.AddResource("ID_txt_Resource_07", "")
                         resXWriter.AddResource("ID_txt_Resource_08", "")
                         resXWriter.AddResource("ID_txt_Resource_09", "")
@@ -266,9 +267,8 @@ Module Localization
                         resXWriter.AddResource("ID_txt_Resource_16", "")
                         resXWriter.AddResource("ID_txt_Resource_17", "")
                         resXWriter.AddResource("ID_txt_Resource_18", "")
-                        resXWriter.AddResource("ID_txt_Resource_19", "")
-                        resXWriter.AddResource("ID_txt_Resource_20", "Zurück" & vbCrLf & _
-                                                      "Das Fenster minimieren ohne die Konvertierung zu starten.")
+                        resXWriter.AddResource("ID_txt_Resource_19", "Cancel")
+                        resXWriter.AddResource("ID_txt_Resource_20", "")
                         resXWriter.AddResource("ID_txt_Resource_21", "Settings")
                         resXWriter.AddResource("ID_txt_Resource_22", "Available Profiles")
                         resXWriter.AddResource("ID_txt_Resource_23", "IO")
@@ -344,6 +344,8 @@ Module Localization
                     Localize_UserControl_TipConvertRule(resXWriter, curLanguage)
                     Localize_UserControl_LoadProbeConvertRule(resXWriter, curLanguage)
                     Localize_UserControl_LoadMachineConvertRule(resXWriter, curLanguage)
+
+                    Localize_Hauptaktivitäten(resXWriter, curLanguage)
 
                     Localize_Window_IDRule(resXWriter, curLanguage)
 
@@ -466,7 +468,7 @@ Module Localization
                     w.AddResource("ID_ttp_ConvertProbe_Rule002", "Zu diesem Schema konvertieren")
                     w.AddResource("ID_txt_ConvertProbeNew", "nach")
                 Case "gb"
-                    w.AddResource("ID_txt_ConvertProbe", "Convert probeшsystem: ")
+                    w.AddResource("ID_txt_ConvertProbe", "Convert probe system: ")
                     w.AddResource("ID_ttp_ConvertProbe_Rule001", "")
                     w.AddResource("ID_ttp_ConvertProbe_Rule002", "")
                     w.AddResource("ID_txt_ConvertProbeNew", "to")
@@ -535,7 +537,7 @@ Module Localization
                     w.AddResource("ID_txt_CreateSetupConfiguration", "Bitte konfigurieren Sie Ihr`e Standardprofil`e")
                     w.AddResource("ID_txt_InstalledTemplates", "Gefundene Software")
                     w.AddResource("ID_txt_SetupConfiguration_03", "IO")
-                    w.AddResource("ID_txt_SetupConfiguration_04", "Cancel")
+                    w.AddResource("ID_txt_SetupConfiguration_04", "")
                     w.AddResource("ID_ttp_InstalledTemplates", "Wählen Sie für welche Software Sie ein Standardprofil hinzufügen möchten:")
                     w.AddResource("ID_txt_AvailableProfiles", "Verfügbare Profile")
                     w.AddResource("ID_txt_ProfilesTobeAdded", "Standardprofile die hinzugefügt werden")
@@ -545,7 +547,7 @@ Module Localization
                     w.AddResource("ID_txt_CreateSetupConfiguration", "Set up your Rename_Profile")
                     w.AddResource("ID_txt_InstalledTemplates", "Installed software")
                     w.AddResource("ID_txt_SetupConfiguration_03", "IO")
-                    w.AddResource("ID_txt_SetupConfiguration_04", "")
+                    w.AddResource("ID_txt_SetupConfiguration_04", "Cancel")
                     w.AddResource("ID_ttp_InstalledTemplates", "Please select the Software for which you want to add a rename profile:")
                     w.AddResource("ID_txt_AvailableProfiles", "Available Profiles")
                     w.AddResource("ID_txt_ProfilesTobeAdded", "Profiles, that will be added")
@@ -783,13 +785,13 @@ Module Localization
                     Case "de"
                         w.AddResource("ID_btn_close_float_window", "x")
                         w.AddResource("ID_btn_Buttons_02", "Gefundene Software")
-                        w.AddResource("ID_btn_open", "Expand")
-                        w.AddResource("ID_btn_close", "Back")
+                        w.AddResource("ID_btn_open", "")
+                        w.AddResource("ID_btn_close", "")
                     Case "gb"
                         w.AddResource("ID_btn_close_float_window", "x")
                         w.AddResource("ID_btn_Buttons_02", "Installed software")
-                        w.AddResource("ID_btn_open", "")
-                        w.AddResource("ID_btn_close", "")
+                        w.AddResource("ID_btn_open", "Expand")
+                        w.AddResource("ID_btn_close", "Back")
                 End Select
 
             Catch ex As Exception
@@ -915,20 +917,6 @@ Module Localization
                     Case "de"
                         w.AddResource("ID_ttp_Tooltip_01", "Standardprofile die hinzugefügt werden")
                         w.AddResource("ID_ttp_Language", "Sprache des Programms und der Meldungen")
-                        w.AddResource("ID_ttp_title", "")
-                        w.AddResource("ID_ttp_btn_open", "")
-                        w.AddResource("ID_ttp_btn_convert", "")
-                        w.AddResource("ID_ttp_btn_close", "")
-                        w.AddResource("ID_ttp_btn_review_error_information", "")
-                        w.AddResource("ID_ttp_Tooltip_08", "")
-                        w.AddResource("ID_ttp_Tooltip_09", "")
-                        w.AddResource("ID_ttp_Tooltip_10", "")
-                        w.AddResource("ID_ttp_Tooltip_11", "")
-                        w.AddResource("ID_ttp_Tooltip_12", "")
-                        w.AddResource("ID_ttp_Tooltip_13", "")
-                    Case "gb"
-                        w.AddResource("ID_ttp_Tooltip_01", "")
-                        w.AddResource("ID_ttp_Language", "Language of the Program and all messages")
                         ' These tooltips span several lines through vbCrLf. The line breaks are
                         ' kept in the stored value.
                         w.AddResource("ID_ttp_title", "Schliessen" & vbCrLf & _
@@ -945,6 +933,20 @@ Module Localization
                         w.AddResource("ID_ttp_btn_review_error_information", "Schreibt Fehlerinformation und Info in log file. " & vbCrLf & _
                                                   "Die Logdateien finden Sie unter: " & vbCrLf & _
                                                   "C:\ProgramData\Microsoft\PCDMIS\PCDRenameTool\Convert.log" & vbCrLf)
+                        w.AddResource("ID_ttp_Tooltip_08", "")
+                        w.AddResource("ID_ttp_Tooltip_09", "")
+                        w.AddResource("ID_ttp_Tooltip_10", "")
+                        w.AddResource("ID_ttp_Tooltip_11", "")
+                        w.AddResource("ID_ttp_Tooltip_12", "")
+                        w.AddResource("ID_ttp_Tooltip_13", "")
+                    Case "gb"
+                        w.AddResource("ID_ttp_Tooltip_01", "")
+                        w.AddResource("ID_ttp_Language", "Language of the Program and all messages")
+                        w.AddResource("ID_ttp_title", "")
+                        w.AddResource("ID_ttp_btn_open", "")
+                        w.AddResource("ID_ttp_btn_convert", "")
+                        w.AddResource("ID_ttp_btn_close", "")
+                        w.AddResource("ID_ttp_btn_review_error_information", "")
                         w.AddResource("ID_ttp_Tooltip_08", "")
                         w.AddResource("ID_ttp_Tooltip_09", "initiate alignment #0")
                         w.AddResource("ID_ttp_Tooltip_10", "")
@@ -969,21 +971,6 @@ Module Localization
 
                 Select Case Language
                     Case "de"
-                        w.AddResource("ID_msg_7601", "")
-                        w.AddResource("ID_msg_7602", "")
-                        w.AddResource("ID_msg_7606", "")
-                        w.AddResource("ID_msg_7607", "")
-                        w.AddResource("ID_btn_11110", "PCDMIS nicht laufen lassen")
-                        w.AddResource("ID_msg_Messages_06", "")
-                        w.AddResource("ID_msg_Messages_07", "")
-                        w.AddResource("ID_msg_Messages_08", "")
-                        w.AddResource("ID_msg_Messages_09", "")
-                        w.AddResource("ID_msg_Messages_10", "")
-                        w.AddResource("ID_msg_Messages_11", "")
-                        w.AddResource("ID_msg_Messages_12", "")
-                        w.AddResource("ID_msg_Messages_13", "")
-                        w.AddResource("ID_msg_Messages_14", "")
-                    Case "gb"
                         w.AddResource("ID_msg_7601", "Sicher, dass Sie das Programm jetzt beenden willen" & vbCrLf & _
                                                   " " & vbCrLf & _
                                                   "Diese Nachricht kann als Vorlage nicht geändert werden. " & vbCrLf & _
@@ -1002,6 +989,21 @@ Module Localization
                         w.AddResource("ID_msg_7606", "Bitte starten Sie PCDMIS neu, um die Suffix in INI zu laden. " & vbCrLf & _
                                                   "Ihre INI-Datei: {0}")
                         w.AddResource("ID_msg_7607", "Bitte wählen Sie einen Standard-Workspace aus.")
+                        w.AddResource("ID_btn_11110", "PCDMIS nicht laufen lassen")
+                        w.AddResource("ID_msg_Messages_06", "")
+                        w.AddResource("ID_msg_Messages_07", "")
+                        w.AddResource("ID_msg_Messages_08", "")
+                        w.AddResource("ID_msg_Messages_09", "")
+                        w.AddResource("ID_msg_Messages_10", "")
+                        w.AddResource("ID_msg_Messages_11", "")
+                        w.AddResource("ID_msg_Messages_12", "")
+                        w.AddResource("ID_msg_Messages_13", "")
+                        w.AddResource("ID_msg_Messages_14", "")
+                    Case "gb"
+                        w.AddResource("ID_msg_7601", "")
+                        w.AddResource("ID_msg_7602", "")
+                        w.AddResource("ID_msg_7606", "")
+                        w.AddResource("ID_msg_7607", "")
                         w.AddResource("ID_btn_11110", "")
                         w.AddResource("ID_msg_Messages_06", "")
                         w.AddResource("ID_msg_Messages_07", "")

@@ -41,13 +41,13 @@ Module Module_TaskDialoge
                 w.AddResource("TaskDialog_KeepWorkspace_Title", "Convertir nombre de carpeta")
 
             Case LANG_EN
-                w.AddResource("TaskDialog_KeepFilesystem_ShowAgain", "Never show this message again and bypass this message in the future.")
-                w.AddResource("TaskDialog_KeepFilesystem_Button_No", "No, there is no rule for renaming the files in the folder.")
-                w.AddResource("TaskDialog_KeepFilesystem_Button_Yes", "Yes, keep the existing files in the folder.")
-                w.AddResource("TaskDialog_KeepFilesystem_Footer", "A rule for renaming the files can be created in the converter.")
-                w.AddResource("TaskDialog_KeepFilesystem_Caption", "Should the files in the folder be renamed?")
-                w.AddResource("TaskDialog_KeepFilesystem_Instruction", "Use files in folders without converting the file names.")
-                w.AddResource("TaskDialog_KeepFilesystem_Title", "Renaming files within a folder")
+                w.AddResource("TaskDialog_KeepWorkspace_ShowAgain", "Never show this message again and bypass this message in the future.")
+                w.AddResource("TaskDialog_KeepWorkspace_Button_No", "No, there is no rule for renaming the files in the folder.")
+                w.AddResource("TaskDialog_KeepWorkspace_Button_Yes", "Yes, keep the existing files in the folder.")
+                w.AddResource("TaskDialog_KeepWorkspace_Footer", "A rule for renaming the files can be created in the converter.")
+                w.AddResource("TaskDialog_KeepWorkspace_Caption", "Should the files in the folder be renamed?")
+                w.AddResource("TaskDialog_KeepWorkspace_Instruction", "Use files in folders without converting the file names.")
+                w.AddResource("TaskDialog_KeepWorkspace_Title", "Renaming files within a folder")
 
         End Select
     End Sub
@@ -92,7 +92,7 @@ Module Module_TaskDialoge
         Select Case CStr(sLanguage)
 
             Case LANG_DE
-                w.AddResource("TaskDialog_KeepFilesystemConvertRule_ShowAgain", "Meldung nicht mehr anzeigen und immer diese Einstellung beibehalten.")
+                w.AddResource("TaskDialog_KeepWorkspaceConvertRule_ShowAgain", "Meldung nicht mehr anzeigen und immer diese Einstellung beibehalten.")
                 w.AddResource("TaskDialog_KeepWorkspaceConvertRule_Button_No", "Nein!" & vbNewLine & "Keine Konvertierung des Dateinamens durchführen.")
                 ' The key is written with an empty value in every language. A lookup then finds it
                 ' instead of missing it.

@@ -26,32 +26,35 @@ Namespace Converter
                     Select Case value
 
                         Case ENUM_AVALONTHEME.AERO
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/Aero.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Aero.png"))
 
                         Case ENUM_AVALONTHEME.EXPRESSION_DARK
 
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/ExpressionDark.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/ExpressionDark.png"))
 
                         Case ENUM_AVALONTHEME.EXPRESSION_LIGHT
 
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/expressionlight.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/expressionlight.png"))
 
                         Case ENUM_AVALONTHEME.METRO
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/Metro.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Metro.png"))
 
                         Case ENUM_AVALONTHEME.VS2010
 
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/VS2010.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/VS2010.png"))
 
                         Case ENUM_AVALONTHEME.OFFICE2007_BLACK
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/Office2007Black.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Office2007Black.png"))
 
                         Case ENUM_AVALONTHEME.OFFICE2007_BLUE
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/Office2007Blue.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Office2007Blue.png"))
 
                         Case ENUM_AVALONTHEME.OFFICE2007_SILVER
 
-                            returnImage = New BitmapImage(New Uri("Resources/Themes/Office2007Silver.png"))
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Office2007Silver.png"))
+
+                        Case ENUM_AVALONTHEME.GENERIC
+                            returnImage = New BitmapImage(New Uri("pack://application:,,,/Resources/Themes/Generic.png"))
 
                     End Select
 

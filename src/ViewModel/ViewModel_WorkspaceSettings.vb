@@ -89,9 +89,7 @@ Public Class ViewModel_WorkspaceSettings
             If System.Windows.Application.Current.TryFindResource("AvalonThemeKey") IsNot Nothing Then
                 System.Windows.Application.Current.Resources("AvalonThemeKey") = value
             End If
-            ' The notification name is "Theme", not "AvalonTheme", so bindings on this property's
-            ' own name are not refreshed by it.
-            OnPropertyChanged(("Theme"))
+            OnPropertyChanged(("AvalonTheme"))
         End Set
     End Property
 
