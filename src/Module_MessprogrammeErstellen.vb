@@ -103,6 +103,9 @@ Module Module_MessprogrammeErstellen
                     ' conversion.
                     i_VM_Workspace.VM_WorkspaceSettings.WasPCDVisible = CBool(i_PCD.Visible)
                     i_PP = i_PCD.ActivePartProgram
+                    ' With no program open in the application, the part program chosen by Select
+                    ' Part Program (kept in the workspace settings) is opened.
+                    If i_PP Is Nothing AndAlso Not String.IsNullOrEmpty(i_VM_Workspace.VM_WorkspaceSettings.PartProgram) Then i_PP = i_PPs.Open(i_VM_Workspace.VM_WorkspaceSettings.PartProgram, "")
                 Else
                     ' Without a running measurement application, the method returns without a
                     ' message.
@@ -134,6 +137,8 @@ Module Module_MessprogrammeErstellen
                         ' This is the start time the completed handler uses to compute the total
                         ' duration.
                         _Date1 = Date.Now
+                        ' The elapsed-time timer runs on the UI thread while the worker runs.
+                        Start_DispatcherTimer()
                         _AsyncWorker.RunWorkerAsync()
                     End If
                 Else
@@ -194,9 +199,13 @@ Module Module_MessprogrammeErstellen
             Dim _PpOriginale As String = i_VM_Workspace.VM_WorkspaceSettings.PartProgram.Substring(0, i_VM_Workspace.VM_WorkspaceSettings.PartProgram.Length - PPFileInfo.Extension.Length) & ".txt"
             Dim _PpOriginaleFileInfo As New System.IO.FileInfo(_PpOriginale)
             ' The backup folder is "Original" beside the program and is created on first use.
-            Dim _DirectoryOfOriginaleFileInfo As New System.IO.DirectoryInfo(PPFileInfo.DirectoryName & "\Original")
+            Dim _DirectoryOfOriginaleFileInfo As New System.IO.DirectoryInfo(PPFileInfo.DirectoryName & "\Original\")
 
             If Not _DirectoryOfOriginaleFileInfo.Exists Then _DirectoryOfOriginaleFileInfo.Create()
+            ' The converted programs go to "Converted" beside the program, where the result dialog
+            ' looks for them (ViewModel_RenameConfiguration.Get_FilenameOfConvertedPartProgram).
+            Dim _DirectoryOfConvertedFileInfo As New System.IO.DirectoryInfo(PPFileInfo.DirectoryName & "\Converted\")
+            If Not _DirectoryOfConvertedFileInfo.Exists Then _DirectoryOfConvertedFileInfo.Create()
             Trace.WriteLine(_DirectoryOfOriginaleFileInfo.FullName & DateHelper.GetTime)
 
             'If the messprogramm exist, copy it
@@ -227,18 +236,18 @@ Module Module_MessprogrammeErstellen
                     Trace.WriteLine("BGW: ")
                     Dim listOfConvertedTipCommand As New List(Of ConvertedTipCommand)
                     ' The converted file name is the base name, "_", the rule set name and the
-                    ' original extension, placed directly after the backup directory's FullName.
+                    ' original extension, placed directly after the Converted directory's FullName.
                     ' For part.prg and rule set A, that is FullName & "part_A.prg".
-                    Dim PPFileName As String = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension 'File to open
-                    Dim PPFileNameOriginale As String = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
+                    Dim PPFileName As String = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension 'File to open
+                    Dim PPFileNameOriginale As String = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
 
                     'Get the file name of the original Partprogramm
                     If i_VM_Workspace.VM_WorkspaceSettings.IsMirrorRequested AndAlso VM_ConverRuleSet.IsMirrorPartProgram Then
                         Dim _MirrorExtensionForMirroredFileName As String = VM_ConverRuleSet.VM_MirrorRule.Get_MirrorExtensionForMirroredFileName()
                         ' The mirror extension goes between the base name and "_" plus the rule
                         ' set name, so the mirrored file name differs from the plain copy's name.
-                        PPFileName = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & _MirrorExtensionForMirroredFileName & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension
-                        PPFileNameOriginale = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & _MirrorExtensionForMirroredFileName & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
+                        PPFileName = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & _MirrorExtensionForMirroredFileName & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension
+                        PPFileNameOriginale = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & _MirrorExtensionForMirroredFileName & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
 
                         VM_StatusBar.TextBox_MainActivity.Text = PPFileInfo.Name & " - " & Localize.Activity.WerkstückprogrammWirdGespiegelt
                         Trace.WriteLine(VM_StatusBar.TextBox_MainActivity.Text)
@@ -246,8 +255,8 @@ Module Module_MessprogrammeErstellen
                         VM_ConverRuleSet.VM_MirrorRule.MirrorThePPFromAutomation(PPFileInfo.FullName, PPFileName, VM_ConverRuleSet.VM_MirrorRule.ReferencePartName, VM_ConverRuleSet.VM_MirrorRule.PartMirrorAxis, VM_ConverRuleSet.VM_MirrorRule.ReportMirrorOptions, VM_ConverRuleSet.VM_MirrorRule.MachineMirrorAxis, i_PCD)
 
                     Else
-                        PPFileName = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension
-                        PPFileNameOriginale = _DirectoryOfOriginaleFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
+                        PPFileName = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & PPFileInfo.Extension
+                        PPFileNameOriginale = _DirectoryOfConvertedFileInfo.FullName & PPFileInfo.Name.Substring(0, PPFileInfo.Name.Length - PPFileInfo.Extension.Length) & "_" & VM_ConverRuleSet.Name & _PpOriginaleFileInfo.Extension
 
                         'Copy the Partprogramm and the described files to working directory
                         If PPFileInfo.Exists Then
@@ -407,6 +416,10 @@ Module Module_MessprogrammeErstellen
             End If
 
             CType(i_VM_TextboxTimer, ViewModel_TextBoxProperties).Visibility = Visibility.Hidden
+
+            ' The run ends with the result dialog: open the original or a converted program, or
+            ' their folder.
+            If Not e.Cancelled Then DelegatePCDRenameResult(i_VM_Workspace)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error by doing the async work in BackgorundWorker", MessageBoxButton.OK, MessageBoxImage.Error)
         Finally
@@ -516,31 +529,14 @@ Module Module_MessprogrammeErstellen
                 If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
                     If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
                         ' Each Group rule receives the ID produced by the rule before it, so the
-                        ' rules chain and their order changes the result. In this pass any result
-                        ' is written, including an empty one.
+                        ' rules chain and their order changes the result. Any result is written,
+                        ' including an empty one.
                         For Each ConvertRuleID As ViewModel_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules
                             Dim SearchIDRule As Class_ConvertRuleID = ConvertRuleID.Read_ConvertRuleID
                             If SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Group Then
                                 _NewID = SearchIDRule.ConvertID(cmd.ID)
                                 cmd.ID = _NewID
                                 cmd.ReDraw()
-                            End If
-                        Next
-                    End If
-                End If
-
-                If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
-                    If CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID IsNot Nothing Then
-                        Dim _NewFeatureID As String
-                        ' This second rule list runs after VM_ConvertIDRules on the already
-                        ' converted ID. Here an empty result leaves the ID unchanged.
-                        For Each _ConvertRuleFeatureIDParamsCommand As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID
-                            If _ConvertRuleFeatureIDParamsCommand.TargetCommand = ENUM_TARGET_PCDCOMMAND.Group Then
-                                _NewFeatureID = _ConvertRuleFeatureIDParamsCommand.ConvertID(cmd.ID)
-                                If Not String.IsNullOrEmpty(_NewFeatureID) Then
-                                    cmd.ID = _NewFeatureID
-                                    cmd.ReDraw()
-                                End If
                             End If
                         Next
                     End If
@@ -612,7 +608,7 @@ Module Module_MessprogrammeErstellen
                         _ConvertRuleTip = CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertRuleTip_Arm1.ConvertRuleTip
                     ElseIf cmd.SlaveArm AndAlso
                             CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.IsDualArm AndAlso
-                            CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRuleTip_Arm2 IsNot Nothing Then
+                            CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertRuleTip_Arm2 IsNot Nothing Then
 
                         _ConvertRuleTip = CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertRuleTip_Arm2.ConvertRuleTip
                     End If
@@ -805,7 +801,7 @@ Module Module_MessprogrammeErstellen
                 buttonLabels.Add(Localize.TaskDialogResult.Open & " - " & Localize.TaskDialogResult.FolderOneFileOnly & ": " & FileAndFolder(1).DirectoryName)
             Else
                 'TaskDialog: Change in Open-Text
-                buttonLabels.Add(Localize.TaskDialogResult.Open & " - " & Localize.TaskDialogResult.Folder & ": " & FileAndFolder(1).DirectoryName)
+                buttonLabels.Add(Localize.TaskDialogResult.Open & " - " & Localize.TaskDialogResult.Folder & ": " & FileAndFolder(FileAndFolder.Count - 1).DirectoryName)
             End If
 
             'TaskDialog: Specify command buttons
@@ -860,8 +856,8 @@ Module Module_MessprogrammeErstellen
                 If result.CommandButtonResult = FileAndFolder.Count Then
                     'TaskDialog: if last button was clicked, open the folder
                     Dim StartInfo As New ProcessStartInfo() With {.ErrorDialog = True, .UseShellExecute = True}
-                    If FileAndFolder(1) IsNot Nothing AndAlso FileAndFolder(1).Exists Then
-                        StartInfo.FileName = FileAndFolder(1).DirectoryName
+                    If FileAndFolder(FileAndFolder.Count - 1) IsNot Nothing AndAlso FileAndFolder(FileAndFolder.Count - 1).Exists Then
+                        StartInfo.FileName = FileAndFolder(FileAndFolder.Count - 1).DirectoryName
                     End If
                     System.Diagnostics.Process.Start(StartInfo)
                 Else

@@ -10,10 +10,10 @@
 '     ASSIGN, IF, ELSE, ENDIF, WHILE, ENDWHILE, GOTO, LABEL (flow control),
 '     or a number: the OBTYPE of a command added with a type that has no keyword here.
 '     Any other keyword is kept as it is and makes a command of type 0 that is none of the above.
-' ID is the command's label; for a dimension it is also DimensionCommand.ID.
+' ID is the command's label; for a dimension it is also DimensionCommand.ID, for a TIP the tip
+' (ActiveTipCommand.TipID).
 ' The keys the stand-in reads and writes:
-'     arm=1 or arm=2                MasterArm / SlaveArm
-'     tip=<tip>                     TIP: ActiveTipCommand.TipID
+'     arm=1 or arm=2                MasterArm / SlaveArm (without it: the master arm, the only arm)
 '     file=<probe file>             LOADPROBE: LoadProbeCommand.FileName
 '     machine=<machine>             LOADMACHINE: LoadMachineCommand.MachineName
 '     right=<expression>            flow control: the right side of the assignment
@@ -209,10 +209,10 @@ Namespace PCDLRN
             End Get
         End Property
 
-        ''' <summary>True when the command runs on the master arm.</summary>
+        ''' <summary>True when the command runs on the master arm, also when no arm is given (one arm).</summary>
         Public ReadOnly Property MasterArm As Boolean
             Get
-                Return GetField("arm") = "1"
+                Return GetField("arm") <> "2"
             End Get
         End Property
 

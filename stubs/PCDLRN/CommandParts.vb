@@ -39,13 +39,13 @@ Namespace PCDLRN
             _command = command
         End Sub
 
-        ''' <summary>The tip this command makes active (key "tip").</summary>
+        ''' <summary>The tip this command makes active, which is the command's ID.</summary>
         Public Property TipID As String
             Get
-                Return _command.GetField("tip")
+                Return _command.ID
             End Get
             Set(value As String)
-                _command.SetField("tip", value)
+                _command.ID = value
             End Set
         End Property
     End Class
