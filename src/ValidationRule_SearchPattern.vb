@@ -30,7 +30,6 @@ Public Class ValidationRule_SearchPattern
                                 Dim aRegex As New Regex(aConversionRuleID.SearchPattern)
                             End If
                             result = ValidationResult.ValidResult
-                            Exit For
 
                         Case GetType(PCDMIS_RenameTool.ViewModel.ViewModel_ConvertRuleID).Name
                             Dim aConversionRuleID As ViewModel.ViewModel_ConvertRuleID = DirectCast(item, ViewModel.ViewModel_ConvertRuleID)
@@ -38,7 +37,6 @@ Public Class ValidationRule_SearchPattern
                                 Dim aRegex As New Regex(aConversionRuleID.SearchPattern)
                             End If
                             result = ValidationResult.ValidResult
-                            Exit For
                     End Select
                 Next
             End If

@@ -83,7 +83,7 @@ Public Class Window_IDRule
 
     ''' <summary>
     ''' Only the OK and Cancel buttons set ExitFromDialog, so a close from the title bar arrives
-    ''' here as CLOSER and asks whether to keep the changes.
+    ''' here as CLOSER and asks whether to keep the changes; Yes is then handled as OK.
     ''' </summary>
     Private Sub Window_IDRule_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
@@ -95,6 +95,9 @@ Public Class Window_IDRule
                     Dim Titel As String = i_VM_Workspace.Localize.Title.Edit_IDConvertRule
                     Dim ErgebnisDialog As MessageBoxResult = MessageBox.Show(i_VM_Workspace.Localize.Message.SaveIDConvertRule_Messagebox_Text, i_VM_Workspace.Localize.Message.SaveIDConvertRule_Messagebox_Title, MessageBoxButton.YesNo, MessageBoxImage.Question)
                     If ErgebnisDialog = MessageBoxResult.Yes Then
+                        ' Yes keeps the changes as OK does, with the same checks.
+                        Me.ExitFromDialog = ViewModel.ENUM_EXITFROMDIALOG.OK
+                        Window_IDRule_Closing(sender, e)
                     Else
                         Me.VM_NewIDConvertRule = Nothing
                     End If
@@ -110,7 +113,6 @@ Public Class Window_IDRule
                     ' The result is the view model bound as DataContext, which wraps
                     ' _IDConvertRuleClone, not the view model passed to the constructor.
                     Me.VM_NewIDConvertRule = TryCast(Me.DataContext, ViewModel.ViewModel_ConvertRuleID)
-                    Me.VM_NewIDConvertRule.IsEditable = False
                     Select Case Me.DialogMode
                         Case ENUM_DIALOG_MODE.ADD
                             If Me.VM_NewIDConvertRule.IsIDAlreadyUseInWorkspaceOrFileystem Then
@@ -126,6 +128,8 @@ Public Class Window_IDRule
                                 Me.VM_NewIDConvertRule = Nothing
                             End If
                     End Select
+                    ' Only a rule that is handed back becomes read-only; a refused one stays editable.
+                    If Me.VM_NewIDConvertRule IsNot Nothing Then Me.VM_NewIDConvertRule.IsEditable = False
 
             End Select
         Catch ex As Exception

@@ -106,7 +106,6 @@ Public Class Class_ConvertRuleID
         End Set
     End Property
 
-    <DefaultValue("Test")>
     Public Property SearchPattern As String
         Get
             Return _SearchPattern
@@ -173,11 +172,13 @@ Public Class Class_ConvertRuleID
             ' in it and the result holds them all.
             Dim CharActText() As Char = sOldID.ToCharArray
             Dim CaptureIndex As Integer = -1
+            Dim MatchNumber As Integer = -1
             'Hier muss die Ersetzung stattfinden
 
             For Each m As Match In mc
                 Dim ActText As String = m.Value
                 CaptureIndex = m.Index
+                MatchNumber += 1
                 Select Case RenameType
                     Case ENUM_RENAME_TYPE.Replace
 
@@ -189,7 +190,7 @@ Public Class Class_ConvertRuleID
                             ' Letter positions are 1-based and counted from the start of each
                             ' match: a match at index 3 with pair Index 2 edits character 4 of the
                             ' whole ID.
-                            If LetterPair.Index - 1 < CharActText.Length Then
+                            If m.Index + LetterPair.Index - 1 < CharActText.Length Then
                                 ActPosition = m.Index + LetterPair.Index - 1
                                 ReplaceDirection = LetterPair.ReplaceDirection
                                 ' A direction of 0 swaps one way only: FirstLetter becomes
@@ -211,20 +212,20 @@ Public Class Class_ConvertRuleID
                         ConvertID = New String(CharActText)
 
                     Case ENUM_RENAME_TYPE.Append
-                        ' A match at the start gets AppendString right after it, and the rest of
-                        ' the ID is added below: "AB12", pattern "AB", AppendString "_X" gives
-                        ' "AB_X12".
-                        If CaptureIndex = 0 Then
+                        ' The first match gets the text before it and AppendString right after
+                        ' it, and the rest of the ID is added below: "AB12", pattern "AB",
+                        ' AppendString "_X" gives "AB_X12".
+                        If MatchNumber = 0 Then
                             ConvertID = sOldID.Substring(0, m.Index) & ActText & AppendString
                         End If
-                        If CaptureIndex > 0 AndAlso CaptureIndex < mc.Count Then
-                            Dim s As Integer = mc(CaptureIndex - 1).Index + mc(CaptureIndex - 1).Length
+                        If MatchNumber > 0 AndAlso MatchNumber < mc.Count Then
+                            Dim s As Integer = mc(MatchNumber - 1).Index + mc(MatchNumber - 1).Length
                             Dim n As Integer = m.Index - s
                             Dim TextActPart As String = sOldID.Substring(s, n)
                             ConvertID = ConvertID & TextActPart
                             ConvertID = ConvertID & ActText & AppendString
                         End If
-                        If CaptureIndex = mc.Count - 1 Then
+                        If MatchNumber = mc.Count - 1 Then
                             Dim s As Integer = m.Index + ActText.Length
                             Dim n As Integer = sOldID.Length - s
                             Dim TextActPart As String = sOldID.Substring(s, sOldID.Length - s)
@@ -243,9 +244,9 @@ Public Class Class_ConvertRuleID
                         ' back unchanged.
                         If mc.Count = 1 Then
                             If CaptureIndex = 0 Then
-                                ConvertID = AppendString & sOldID.Substring(0, m.Index) & ActText
+                                ConvertID = AppendString & sOldID.Substring(0, m.Index) & ActText & sOldID.Substring(m.Index + ActText.Length)
                             ElseIf CaptureIndex > 0 Then
-                                ConvertID = sOldID.Substring(0, m.Index) & AppendString & ActText
+                                ConvertID = sOldID.Substring(0, m.Index) & AppendString & ActText & sOldID.Substring(m.Index + ActText.Length)
                             End If
                         End If
                 End Select

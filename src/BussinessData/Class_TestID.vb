@@ -70,7 +70,7 @@ Public Class Class_TestID
         End Get
         Set(ByVal value As String)
             _ID = value
-            OnPropertyChanged("_ID")
+            OnPropertyChanged("ID")
         End Set
     End Property
 
@@ -82,7 +82,7 @@ Public Class Class_TestID
         End Get
         Set(ByVal value As String)
             _RenamedID = value
-            OnPropertyChanged("_RenamedID")
+            OnPropertyChanged("RenamedID")
         End Set
     End Property
 

@@ -48,8 +48,9 @@ Namespace ViewModel
 
 
         ''' <summary>
-        ''' ItemsList is late bound: it needs Count and GetItemAt at run time. Returns False on an
-        ''' empty list or an exception, otherwise True, even when nothing was selected.
+        ''' ItemsList is late bound: it needs Count at run time; a ListCollectionView is read by
+        ''' GetItemAt, any other list by its IList indexer. Returns False on an empty list or an
+        ''' exception, otherwise True, even when nothing was selected.
         ''' </summary>
         Public Shared Function Update_SelectedItem(ByRef SelectedItem As Object, ItemsList As Object, SelectedItemIndex As Integer) As Boolean
             Dim OperationResult = False
@@ -70,7 +71,7 @@ Namespace ViewModel
                     Dim listView As ListCollectionView
                     listView = TryCast(ItemsList, ListCollectionView)
                     If listView Is Nothing Then
-                        SelectedItem = ItemsList.GetItemAt(SelectedItemIndex)
+                        SelectedItem = DirectCast(ItemsList, System.Collections.IList)(SelectedItemIndex)
                     Else
                         SelectedItem = listView.GetItemAt(SelectedItemIndex)
                     End If

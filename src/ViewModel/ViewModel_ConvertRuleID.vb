@@ -322,8 +322,8 @@ Partial Public Class ViewModel_ConvertRuleID
                 Next
             Next
             'Check filesystem
-            VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.pcdrc")
-            For Each file As System.IO.FileInfo In VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.pcdrc")
+            VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.xml")
+            For Each file As System.IO.FileInfo In VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.xml")
                 Dim FileNameNoExtension = file.Name.Substring(0, file.Name.Length - 4)
                 If Me.Name = FileNameNoExtension Then
                     Anwser = True
@@ -610,6 +610,7 @@ Partial Public Class ViewModel_ConvertRuleID
         ' selected, IndexOf(Nothing) gives -1 and nothing is removed.
         TmpIndex = Me.LetterPairs.IndexOf(Me.SelectedLetterPair)
         If Not Me.SelectedLetterPair Is Nothing Then
+            Me.ConvertRuleForID.LetterPairs.Remove(Me.SelectedLetterPair.ExchangeLetterPair)
             Me.LetterPairs.Remove(Me.SelectedLetterPair)
         End If
         ' The selected item is read after removal and is handed to Update_SelectedItem together
@@ -638,6 +639,7 @@ Partial Public Class ViewModel_ConvertRuleID
     ''' </summary>
     Private Sub SubCopyLetterPair()
         Dim ExchangeLetterPair As Class_ExchangeLetterPair = Me.SelectedLetterPair.ExchangeLetterPair.Clone
+        Me.ConvertRuleForID.LetterPairs.Add(ExchangeLetterPair)
         Dim LetterPair As New ViewModel_LetterPair(ExchangeLetterPair, Me.VM_Workspace)
         Me.LetterPairs.Add(LetterPair)
     End Sub

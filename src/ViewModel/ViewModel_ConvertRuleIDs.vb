@@ -180,13 +180,13 @@ Namespace ViewModel
         Public Overloads Function Add(ByRef Item As ViewModel_ConvertRuleID) As Boolean
             Dim Retval As Boolean = False
             Try
-                ' The item joins the collection before its back-references are set. Listeners to
-                ' the collection change see it with its old VM_Workspace and VM_ConvertRuleIDs.
-                MyBase.Add(Item)
+                ' The back-references are set before the item joins the collection, so Nothing
+                ' fails here and is not added.
                 Item.VM_Workspace = VM_Workspace
                 ' An item belongs to one list at a time. Adding it here moves its back-reference
                 ' away from any earlier list.
                 Item.VM_ConvertRuleIDs = Me
+                MyBase.Add(Item)
                 Retval = True
 
             Catch ex As Exception
@@ -388,14 +388,13 @@ Namespace ViewModel
         Private Function Find_AvailableIDConvertRulesInWorkspaceAndFileSystem() As ViewModel_ConvertRuleIDs
             Dim ReturnValue As New ViewModel_ConvertRuleIDs(VM_Workspace)
             Try
-                ' Loops over the DeepCopy result rather than the live configuration list.
-                For Each TheViewModel_RenameConfiguration As ViewModel_RenameConfiguration In VM_Workspace.VM_RenameConfigurations.DeepCopy
+                ' Reads the rule lists of the configurations as they are shown, and offers copies
+                ' of their rules, so the configurations' own rule objects stay untouched.
+                For Each TheViewModel_RenameConfiguration As ViewModel_RenameConfiguration In VM_Workspace.VM_RenameConfigurations
                     For Each TheViewModel_ConvertID As ViewModel_ConvertRuleID In TheViewModel_RenameConfiguration.VM_ConvertIDRules
                         If Find_ByID(TheViewModel_ConvertID.Name, ReturnValue) Is Nothing Then
                             If Find_ByID(TheViewModel_ConvertID.Name, Me) Is Nothing Then
-                                ' This Add sets the configuration's rule object to point at the
-                                ' temporary list.
-                                ReturnValue.Add(TheViewModel_ConvertID)
+                                ReturnValue.Add(New ViewModel_ConvertRuleID(TheViewModel_ConvertID.Read_ConvertRuleID, VM_Workspace))
                             End If
 
                         End If
