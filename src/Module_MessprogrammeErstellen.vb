@@ -647,8 +647,8 @@ Module Module_MessprogrammeErstellen
                     If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
 
 
-                        If CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID IsNot Nothing Then
-                            For Each ConvertRuleID As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID
+                        If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
+                            For Each ConvertRuleID As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules.Select(Function(r) r.Read_ConvertRuleID)
 
                                 ' For dimensions, the rule renames the ID of the dimension command
                                 ' object rather than cmd.ID.
@@ -667,8 +667,8 @@ Module Module_MessprogrammeErstellen
                     Dim _Count As Integer
                     Dim _NewComment As String
                     If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
-                        If CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID IsNot Nothing Then
-                            For Each ConvertRuleID As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).RenameConfiguration.ConvertRulesFeatureID
+                        If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
+                            For Each ConvertRuleID As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules.Select(Function(r) r.Read_ConvertRuleID)
 
                                 Dim Kommentar As String
                                 If ConvertRuleID.TargetCommand = ENUM_TARGET_PCDCOMMAND.Comment Then
