@@ -18,7 +18,8 @@ Public Class UserControl_EditConfiguration
 
         ' Add any initialization after the InitializeComponent() call.
         Try
-            ' Bindings in this control resolve against its own properties, such as Localize.
+            ' The control itself (Localize) is its DataContext; its inner Grid binds the
+            ' configuration selected in the workspace (see the XAML).
             Me.DataContext = Me
             Localize = ViewModel.ViewModel_WorkSpace.Workspace.Localize
             ' Titles are copied once here, so a later language change does not update them.

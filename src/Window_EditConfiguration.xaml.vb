@@ -57,10 +57,6 @@ Partial Public Class Window_EditConfiguration
     Property ExitFromDialog As ViewModel.ENUM_EXITFROMDIALOG = ViewModel.ENUM_EXITFROMDIALOG.CLOSER
     Private Sub Window_EditConfiguration_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Try
-            ' Runs on every close attempt, including refused ones, so the tips are no longer
-            ' editable afterwards.
-            Me.VM_SelectedRenameConfiguration.VM_ConvertRuleTip_Arm1.IsEditable = False
-            Me.VM_SelectedRenameConfiguration.VM_ConvertRuleTip_Arm2.IsEditable = False
             ' The default CLOSER refuses the close, so the window can only be closed after OK or
             ' Cancel. OK closes with DialogResult True, while CANCEL closes without setting it.
             Select Case Me.ExitFromDialog
@@ -69,6 +65,11 @@ Partial Public Class Window_EditConfiguration
                 Case ViewModel.ENUM_EXITFROMDIALOG.CLOSER
                     e.Cancel = True
             End Select
+            ' Only a close that goes ahead makes the tips read-only again.
+            If Not e.Cancel Then
+                Me.VM_SelectedRenameConfiguration.VM_ConvertRuleTip_Arm1.IsEditable = False
+                Me.VM_SelectedRenameConfiguration.VM_ConvertRuleTip_Arm2.IsEditable = False
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "", MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try

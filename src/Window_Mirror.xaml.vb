@@ -29,6 +29,9 @@ Public Class Window_Mirror
 
     Private Sub Button_MirrorPP_Click(sender As Object, e As RoutedEventArgs)
         Try
+            ' The live workspace values behind the two fields.
+            i_MirrorSettings = VM_WorkSpace.VM_DefaultMirrorSettings
+            m_PCD = VM_WorkSpace.VM_PCD.PCD
             'Remember the mirror options
             With i_MirrorSettings
                 ' The enum values are stored as integers so the options come back in the next

@@ -82,6 +82,8 @@ Public Class Class_Konfiguration
             _IsDualArm = .IsDualArm
             _Name = .Name
             _IsMarkedToUseIt = .IsMarkedToUseIt
+            _IsMirrorPartProgram = .IsMirrorPartProgram
+            If .MirrorRule IsNot Nothing Then _MirrorRule = .MirrorRule.DeepCopy()
         End With
     End Sub
 #End Region

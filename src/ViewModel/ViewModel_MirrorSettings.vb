@@ -44,10 +44,6 @@ Namespace ViewModel
 
                 Me.MachineMirrorAxis = Me.DefaultMirrorRule.MachineMirrorAxis
 
-                ' Starts with a FileInfo built from the localized prompt text, so the UI shows
-                ' that prompt until a real reference file is found.
-                Me._FileInfoReferencePartName = New System.IO.FileInfo(Me.Localize.Text.TextBox_SelectReferencePartProgram)
-
                 'referenceProgramm Action
                 If String.IsNullOrEmpty(Me.DefaultMirrorRule.ReferencePartName) = False Then
                     FI = New System.IO.FileInfo(Me.DefaultMirrorRule.ReferencePartName)
@@ -460,7 +456,8 @@ Namespace ViewModel
 
         Private Sub Method_Command_MirrorSetup_Cancel()
             Trace.WriteLine("Set DefaultMirrorSettings back to originalMirrorRule")
-            'reset Values
+            'reset Values, in the workspace settings (which are saved) as well
+            Me.VM_WorkSpace._WorkspaceSettings.DefaultMirrorSettings = Me.VM_WorkSpace.VM_DefaultMirrorSettings.OriginalMirrorRule
             Me.VM_WorkSpace.VM_DefaultMirrorSettings = New ViewModel_MirrorSettings(Me.VM_WorkSpace.VM_DefaultMirrorSettings.OriginalMirrorRule, Me.VM_WorkSpace)
             Me.VM_WorkSpace.Window_Mirror.Close()
         End Sub
@@ -504,8 +501,8 @@ Namespace ViewModel
             Try
                 Dim op As New Microsoft.WindowsAPICodePack.Dialogs.CommonOpenFileDialog
 
-                FI = Me.VM_WorkSpace.Get_LastUsedFileName(My.Settings.LastUserSelectedPP, My.Computer.FileSystem.SpecialDirectories.MyDocuments)
-                Dim DirectoryInfo As System.IO.DirectoryInfo = Me.VM_WorkSpace.Get_LastUsedDirectoryName(My.Settings.LastUserSelectedPPDirectory, My.Computer.FileSystem.SpecialDirectories.MyDocuments)
+                FI = Me.VM_WorkSpace.Get_LastUsedFileName(My.Settings.LastUserSelectedReferencePP, My.Computer.FileSystem.SpecialDirectories.MyDocuments)
+                Dim DirectoryInfo As System.IO.DirectoryInfo = Me.VM_WorkSpace.Get_LastUsedDirectoryName(My.Settings.LastUserSelectedReferencePPDirectory, My.Computer.FileSystem.SpecialDirectories.MyDocuments)
                 With op
                     ' Opens in the last used directory, with MyDocuments passed as the fallback.
                     .InitialDirectory = DirectoryInfo.FullName
@@ -516,13 +513,10 @@ Namespace ViewModel
                     .Filters.Add(New Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogFilter(Me.Localize.Text.Description_PCDMIS_Needed_PartProgramFiles, "*.txt"))
                     If .ShowDialog = Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogResult.Ok Then
 
-                        ' The chosen file also becomes the workspace's PartProgram.
-                        Me.VM_WorkSpace.VM_WorkspaceSettings.PartProgram = .FileName
-
                         FI = New System.IO.FileInfo(.FileName)
 
-                        My.Settings.LastUserSelectedPP = FI.FullName
-                        My.Settings.LastUserSelectedPPDirectory = FI.DirectoryName
+                        My.Settings.LastUserSelectedReferencePP = FI.FullName
+                        My.Settings.LastUserSelectedReferencePPDirectory = FI.DirectoryName
 
                         ' Persisted so that the next dialog opens at this file's directory.
                         My.Settings.Save()

@@ -196,10 +196,11 @@ Partial Public Class ViewModel_RenameConfiguration
         Set(value As Boolean)
             Me._RenameConfiguration.IsMirrorPartProgram = value
             ' Enabling mirroring creates its view model from a deep copy of the workspace default
-            ' rule, so edits here never change that default. An existing mirror view model is kept
-            ' as it is.
+            ' rule, so edits here never change that default. The configuration keeps the same rule
+            ' object. An existing mirror view model is kept as it is.
             If value AndAlso Me.VM_MirrorRule Is Nothing Then
                 Dim Machine = VM_Workspace.VM_DefaultMirrorSettings.DefaultMirrorRule.DeepCopy
+                Me._RenameConfiguration.MirrorRule = Machine
                 Me.VM_MirrorRule = New ViewModel_MirrorSettings(Machine, VM_Workspace)
             ElseIf Not value And Not Me.VM_MirrorRule Is Nothing Then ' nulll mirror if set to false
                 Me.VM_MirrorRule = Nothing
@@ -490,6 +491,10 @@ Partial Public Class ViewModel_RenameConfiguration
             If Not Me.VM_Workspace.VM_WorkspaceSettings Is Nothing Then
                 Me.IsMirrorEnabledFromWorkspace = VM_Workspace.VM_WorkspaceSettings.IsMirrorRequested
             End If
+
+            ' Most members above were written through their fields; an empty name tells bound views
+            ' that every property of this item may have changed (a rebuild after Cancel).
+            OnPropertyChanged(String.Empty)
 
             Result = True
 

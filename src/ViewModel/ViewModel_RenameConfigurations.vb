@@ -66,18 +66,21 @@ Public Class ViewModel_RenameConfigurations
 
     ''' <summary>
     ''' Copy constructor. Each business configuration is deep-copied, so editing the copy leaves the
-    ''' source list's data untouched.
+    ''' source list's data untouched. The copy gets its own name-sorted view, as it may become the
+    ''' live list.
     ''' </summary>
     Sub New(ByRef LocViewModel_RenameConfigurations As ViewModel_RenameConfigurations, ByRef VM_TheWorkSpace As ViewModel_WorkSpace)
         Try
             _VM_WorkSpace = VM_TheWorkSpace
             ' Writes the backing field directly, so ActiveDocument is not changed and no change
-            ' notification is raised during copying. No sorted view is created here.
+            ' notification is raised during copying.
             _SelectedIndex = LocViewModel_RenameConfigurations.SelectedIndex
             For Each ActConfig As ViewModel_RenameConfiguration In LocViewModel_RenameConfigurations
                 Dim mRenameConfiguration As BussinessData.Class_Konfiguration = ActConfig.RenameConfiguration.DeepCopy
                 Me.Add(New ViewModel_RenameConfiguration(mRenameConfiguration, VM_TheWorkSpace, Nothing))
             Next
+            RenameConfigurationsView = TryCast(CollectionViewSource.GetDefaultView(Me), ListCollectionView)
+            RenameConfigurationsView.SortDescriptions.Add(New SortDescription("Name", ListSortDirection.Ascending))
         Catch ex As Exception
             MessageBox.Show(ex.Message, Localize.Header.Error, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
@@ -294,8 +297,7 @@ Public Class ViewModel_RenameConfigurations
     End Function
 
     ''' <summary>
-    ''' Produces independent business data through the copy constructor. The copy gets no sorted
-    ''' view.
+    ''' Produces independent business data through the copy constructor, with its own sorted view.
     ''' </summary>
     Public Function DeepCopy() As ViewModel_RenameConfigurations
         Return New ViewModel_RenameConfigurations(Me, Me.VM_WorkSpace)
@@ -382,10 +384,11 @@ Public Class ViewModel_RenameConfigurations
             If (_Command_RemoveConfiguration Is Nothing) Then _
                 _Command_RemoveConfiguration = New RelayCommand(Sub()
                                                                     Try
-                                                                        ' Read before anything is removed. The same number
-                                                                        ' is used both to remove from the sorted view and to
-                                                                        ' pick the next selection.
-                                                                        Dim index As Integer = SelectedIndex
+                                                                        ' Read before anything is removed: the selected item's
+                                                                        ' position in the sorted view. The same number is used
+                                                                        ' both to remove from that view and to pick the next
+                                                                        ' selection.
+                                                                        Dim index As Integer = RenameConfigurationsView.IndexOf(SelectedItem)
 
                                                                         ' Removed from the workspace file list first;
                                                                         ' UpdateView then rebuilds that list from the view
