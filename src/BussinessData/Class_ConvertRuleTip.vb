@@ -10,8 +10,7 @@ Public Class Class_ConvertRuleTip
     End Sub
 
     ''' <summary>
-    ''' Tip pairs are copied one by one so the copy can be edited alone; TestIDs start empty in the
-    ''' copy.
+    ''' Tip pairs and test IDs are copied one by one so the copy can be edited alone.
     ''' </summary>
     Sub New(ByVal locConvertRuleTip As Class_ConvertRuleTip)
         With locConvertRuleTip
@@ -24,6 +23,9 @@ Public Class Class_ConvertRuleTip
             _FlipC = .FlipC
             For Each TipNumberPair In .TipNumberPairs
                 _TipNumberPairs.Add(TipNumberPair.DeepCopy)
+            Next
+            For Each TestID In .TestIDs
+                _TestIDs.Add(TestID.DeepCopy)
             Next
         End With
     End Sub

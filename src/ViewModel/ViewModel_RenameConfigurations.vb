@@ -65,7 +65,7 @@ Public Class ViewModel_RenameConfigurations
     End Sub 'New
 
     ''' <summary>
-    ''' Copy constructor. Each business configuration is deep-copied, so editing the copy leaves the
+    ''' Copy constructor. Each configuration is deep-copied as it stands, so editing the copy leaves the
     ''' source list's data untouched. The copy gets its own name-sorted view, as it may become the
     ''' live list.
     ''' </summary>
@@ -76,7 +76,7 @@ Public Class ViewModel_RenameConfigurations
             ' notification is raised during copying.
             _SelectedIndex = LocViewModel_RenameConfigurations.SelectedIndex
             For Each ActConfig As ViewModel_RenameConfiguration In LocViewModel_RenameConfigurations
-                Dim mRenameConfiguration As BussinessData.Class_Konfiguration = ActConfig.RenameConfiguration.DeepCopy
+                Dim mRenameConfiguration As BussinessData.Class_Konfiguration = ActConfig.Read_RenameConfig
                 Me.Add(New ViewModel_RenameConfiguration(mRenameConfiguration, VM_TheWorkSpace, Nothing))
             Next
             RenameConfigurationsView = TryCast(CollectionViewSource.GetDefaultView(Me), ListCollectionView)

@@ -319,6 +319,10 @@ Namespace ViewModel
 
                 _VM_RenameConfigurations = New ViewModel_RenameConfigurations(RenameConfigs, Me)
                 VM_RenameConfigurations.VM_WorkSpace = Me
+                ' Every configuration of the workspace is shown as a document, as after Open.
+                For Each item In VM_RenameConfigurations
+                    _files.Add(item)
+                Next
                 Trace.WriteLine("View models initialized.")
 
                 'Creates the ID converten rules view manager.
