@@ -9,10 +9,10 @@ Module Module_KeepIDConvertRuleFromFilesystem
             ' --------------------------------------------------
             ' -------- Close Window ----------------------------
             ' --------------------------------------------------
-            VM_Workspace.VM_Differenzen.ExitFromDialog = ViewModel.ENUM_EXITFROMDIALOG.BUTTON_APPLY_CONVERTRULE_FILESYSTEM
+            VM_Workspace.VM_EquallyNamedConvertIDs.ExitFromDialog = ViewModel.ENUM_EXITFROMDIALOG.BUTTON_APPLY_CONVERTRULE_FILESYSTEM
             ' ExitFromDialog is set before Close, so anything reacting to the window closing
             ' already sees that the file-system rule was kept.
-            VM_Workspace.VM_Differenzen.Window_DifferenteConvertRules.Close()
+            VM_Workspace.Window_SelectConvertRuleID.Close()
 
 
         Catch ex As Exception

@@ -16,7 +16,10 @@ Module Module_MergeWorkspaceWithFileystem
             If rule Is Nothing Then Exit Try
             rule.XMLSerialize(VM_Workspace.VM_FileSystem.DI_Rules.FullName & rule.Name & PCDrenameConstants.FileExtension_XML)
             VM_Workspace.RenameConfigs.Update_ConvertIDRules(rule)
-            VM_Workspace.Update_VM_RenameConfigurations(New ViewModel.ViewModel_ConvertRuleID(rule, VM_Workspace))
+            ' At the start's migration the configuration view models do not exist yet.
+            If VM_Workspace.VM_RenameConfigurations IsNot Nothing Then
+                VM_Workspace.Update_VM_RenameConfigurations(New ViewModel.ViewModel_ConvertRuleID(rule, VM_Workspace))
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, VM_Workspace.Localize.Header.Error, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try

@@ -8,9 +8,9 @@ Module Module_RenameIDConvertRuleFromWorkspace
 
             ' Set before Close, so that anything reacting to the window closing already sees which
             ' button ended the dialog.
-            VM_Workspace.VM_Differenzen.ExitFromDialog = ViewModel.ENUM_EXITFROMDIALOG.BUTTON_RENAME_CONVERTRULE_WORKSPACE
+            VM_Workspace.VM_EquallyNamedConvertIDs.ExitFromDialog = ViewModel.ENUM_EXITFROMDIALOG.BUTTON_RENAME_CONVERTRULE_WORKSPACE
 
-            VM_Workspace.VM_Differenzen.Window_DifferenteConvertRules.Close()
+            VM_Workspace.Window_SelectConvertRuleID.Close()
 
         Catch EX As Exception
 

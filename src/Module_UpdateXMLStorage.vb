@@ -141,15 +141,20 @@ Module Module_UpdateXMLStorage
                 ' The dialog only receives the workspace, so the entry to settle must be set on it
                 ' first.
                 CType(i_VM_WorkSpace, ViewModel.ViewModel_WorkSpace).VM_EquallyNamedConvertID = vm_EqualNamdConvertID
+                ' Each dialog starts with no choice made; the file-system rule (index 0) is compared
+                ' with the first workspace version (index 1), which the dialog's choices read.
+                CType(i_VM_WorkSpace, ViewModel.ViewModel_WorkSpace).CurrentConvertRule = Nothing
+                CType(i_VM_WorkSpace, ViewModel.ViewModel_WorkSpace).VM_EquallyNamedConvertIDs.ExitFromDialog = ENUM_EXITFROMDIALOG.CLOSER
+                CType(i_VM_WorkSpace, ViewModel.ViewModel_WorkSpace).VM_Differenzen.VM_CompareTwoConvertRules = New ViewModel_CompareTwoConvertRules(vm_EqualNamdConvertID.VM_ConvertRuleInFileystem.ConvertRuleForID, vm_EqualNamdConvertID.VM_ListOfConvertRuleInWorkspace(1).ConvertRuleForID, i_VM_WorkSpace)
                 Dim CW_SelectConvertRuleID = New Window_SelectConvertRuleID(i_VM_WorkSpace)
 
                 ' Entries are shown one after another, in list order, and each blocks until
                 ' closed.
                 CW_SelectConvertRuleID.ShowDialog()
 
-                ' The rule in VM_ConvertRuleInFileystem is written into the configurations
-                ' whatever the dialog result was.
-                CType(i_VM_WorkSpace, ViewModel.ViewModel_WorkSpace).RenameConfigs.Update_ConvertIDRules(vm_EqualNamdConvertID.VM_ConvertRuleInFileystem.ConvertRuleForID)
+                ' The rule chosen in the dialog (CurrentConvertRule) is written into its rule file
+                ' and into the configurations; a cancelled dialog changes nothing.
+                Module_MergeWorkspaceWithFileystem.UseThisConvertIDRuleInFilesystemAndWorkspace(i_VM_WorkSpace)
 
             Next
 

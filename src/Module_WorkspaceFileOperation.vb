@@ -38,6 +38,7 @@ Module Module_WorkspaceFileOperation
             Dim workspace = New Class_Konfigurations()
             VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(workspace, VM_WorkSpace)
             VM_WorkSpace.VM_RenameConfigurations.RenameConfigurations.Clear()
+            VM_WorkSpace._files.Clear()
             ' An empty full name makes Save skip writing to a user-chosen file until SaveAs sets
             ' one.
             VM_WorkSpace.VM_WorkspaceSettings.WorkspaceFullName = String.Empty
@@ -76,6 +77,8 @@ Module Module_WorkspaceFileOperation
                         Dim workspace As Class_Workspace = Class_Workspace.XmlDeserialize(.FileName)
                         If workspace IsNot Nothing Then
                             With workspace
+                                VM_WorkSpace.RenameConfigs = .Configurations
+                                VM_WorkSpace._WorkspaceSettings = .WorkspaceSettings
                                 VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(.Configurations, VM_WorkSpace)
                                 VM_WorkSpace.VM_WorkspaceSettings = New ViewModel.ViewModel_WorkspaceSettings(.WorkspaceSettings, VM_WorkSpace)
                             End With
@@ -155,6 +158,7 @@ Module Module_WorkspaceFileOperation
                 Next
             Next
 
+            Save = True
             Trace.WriteLine("Save DONE " & Helper_NS.DateHelper.GetTime)
         Catch ex As Exception
             MessageBox.Show(ex.Message, VM_WorkSpace.Localize.Error.SaveWorkspace, MessageBoxButton.OK, MessageBoxImage.Exclamation)
@@ -199,7 +203,10 @@ Module Module_WorkspaceFileOperation
                     VM_WorkSpace.VM_WorkspaceSettings.WorkspaceFullName = actualFile.FullName
 
                     'Arbeitsbereich neu schreiben:
-                    Dim workspace As New Class_Workspace With {.WorkspaceSettings = VM_WorkSpace.VM_WorkspaceSettings.WorkspaceSettings, .Configurations = VM_WorkSpace.VM_RenameConfigurations.RenameConfigurations}
+                    Dim workspace As New Class_Workspace With {.WorkspaceSettings = VM_WorkSpace.VM_WorkspaceSettings.WorkspaceSettings}
+                    For Each Konfiguration In VM_WorkSpace.VM_RenameConfigurations
+                        workspace.Configurations.Add(Konfiguration.Read_RenameConfig)
+                    Next
                     ' The same workspace is written three times: the default file, a copy named
                     ' after the workspace in the workspace directory, and the file the user chose.
                     workspace.XMLSerialize(VM_WorkSpace.VM_FileSystem.FI_DefaultWorkSpace.FullName)
@@ -235,14 +242,14 @@ Module Module_WorkspaceFileOperation
             For Each config In VM_WorkSpace.VM_RenameConfigurations
                 Dim KonfigurationFullName = VM_WorkSpace.VM_FileSystem.DI_Configurations.FullName & config.Name & ".xml"
                 If savedRules.IndexOf(KonfigurationFullName) = -1 Then
-                    config.RenameConfiguration.XMLSerialize(KonfigurationFullName)
+                    config.Read_RenameConfig.XMLSerialize(KonfigurationFullName)
                     savedRules.Add(KonfigurationFullName)
                 End If
 
                 For Each item In config.VM_ConvertIDRules
                     Dim rulesFullName = VM_WorkSpace.VM_FileSystem.DI_Rules.FullName & item.Name & ".xml"
                     If savedRules.IndexOf(rulesFullName) = -1 Then
-                        item.ConvertRuleForID.XMLSerialize(rulesFullName)
+                        item.Read_ConvertRuleID.XMLSerialize(rulesFullName)
                         savedRules.Add(rulesFullName)
                     End If
                 Next

@@ -76,6 +76,18 @@ Public Class Window_SelectConvertRuleID
     End Property
 
     ''' <summary>
+    ''' Cancel button: records the choice, which the Closing handler evaluates.
+    ''' </summary>
+    Private Sub Button_Cancel_Click(sender As Object, e As RoutedEventArgs)
+        Try
+            i_VM_Workspace.VM_EquallyNamedConvertIDs.ExitFromDialog = ENUM_EXITFROMDIALOG.CANCEL
+            Me.Close()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Closing des Fensters
     ''' </summary>
     ''' <param name="sender">Objekt des Aufrufers</param>
@@ -112,9 +124,30 @@ Public Class Window_SelectConvertRuleID
                     ' CLOSER branch and asks whether to stop the program.
                     i_VM_Workspace.VM_EquallyNamedConvertIDs.ExitFromDialog = ENUM_EXITFROMDIALOG.CLOSER
 
+                    result = OpenTaskDialog_KeepConvertRuleFromFilesystem(i_VM_Workspace)
+
+                    ' Index 0 keeps the file-system rule (rule one) with the target command of the
+                    ' workspace rule; any other answer keeps this window open.
+                    If result.CommandButtonResult = 0 Then
+                        Dim check As BussinessData.ENUM_TARGET_PCDCOMMAND = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
+                        i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleOne.ConvertRuleForID
+                        i_VM_Workspace.CurrentConvertRule.TargetCommand = check
+                    Else
+                        e.Cancel = True
+                    End If
+
                 Case ENUM_EXITFROMDIALOG.BUTTON_APPLY_CONVERTRULE_WORKSPACE
 
                     i_VM_Workspace.VM_EquallyNamedConvertIDs.ExitFromDialog = ENUM_EXITFROMDIALOG.CLOSER
+
+                    result = OpenTaskDialog_KeepConvertRuleFromWorkspace(i_VM_Workspace)
+
+                    ' Index 0 keeps the workspace rule (rule two).
+                    If result.CommandButtonResult = 0 Then
+                        i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID
+                    Else
+                        e.Cancel = True
+                    End If
 
                 Case ENUM_EXITFROMDIALOG.BUTTON_RENAME_CONVERTRULE_WORKSPACE
 
@@ -249,7 +282,7 @@ Public Class Window_SelectConvertRuleID
 
             Options.Content = Content
 
-            Options.MainInstruction = instruction & mainInstruction
+            Options.MainInstruction = instructionText & mainInstruction
 
             Options.ExpandedInfo = expandedInfo
 

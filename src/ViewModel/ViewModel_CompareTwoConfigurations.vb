@@ -62,7 +62,9 @@ Namespace ViewModel
                 'local variables
                 Dim lconvertRuleCount_One As Integer = One.ConvertRulesFeatureID.Count
                 Dim lconvertRuleCount_Two As Integer = Two.ConvertRulesFeatureID.Count
+                If lconvertRuleCount_One <> lconvertRuleCount_Two Then IsConvertRulesFeatureCountChange = True
                 Update_ChangeStatus()
+                Compare_TwoConfigurations = IsDifferenceFound
             Catch ex As Exception
                 Dim message As String = ex.Message
                 MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)

@@ -30,8 +30,11 @@ Namespace ViewModel
             _ConvertRuleTwo = ConvertRuleTwo
             _VM_ConvertRuleOne = New ViewModel_ConvertRuleID(ConvertRuleOne, VM_TheWorkspace)
             _VM_ConvertRuleTwo = New ViewModel_ConvertRuleID(ConvertRuleTwo, VM_TheWorkspace)
-            IsConfigOneEqualConfigTwo(ConvertRuleOne, ConvertRuleTwo)
+            Dim IsDifferent As Boolean = IsConfigOneEqualConfigTwo(ConvertRuleOne, ConvertRuleTwo)
             Update_ChangeStatus()
+            ' Letter-pair, rename type and append string differences set no flag; the result
+            ' of the comparison reports them.
+            If IsDifferent Then IsDifferenceFound = True
         End Sub
 #End Region
 
@@ -143,8 +146,8 @@ Namespace ViewModel
                                     'all letters match, no update required
                                     'search for next convert letter
                                 Else
-                                    ' Letter and index mismatches set no flag, so
-                                    ' Update_ChangeStatus does not report them.
+                                    ' Letter and index mismatches set no flag; they are
+                                    ' reported through the result.
                                     blnUpdate = True
                                     Exit Try
                                 End If
@@ -166,6 +169,10 @@ Namespace ViewModel
                     End If
                     ' A rename type change also sets no flag.
                     If One.RenameType <> Two.RenameType Then
+                        blnUpdate = True
+                        Exit Try
+                    End If
+                    If One.AppendString <> Two.AppendString Then
                         blnUpdate = True
                         Exit Try
                     End If

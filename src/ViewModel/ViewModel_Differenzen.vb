@@ -135,19 +135,19 @@ Partial Public Class ViewModel_Differenzen
 
 
             ' Candidate names come from the second rule of the comparison, not the first.
-            strFi_TempConvRule = VM_Workspace.VM_FileSystem.DI_Rules.FullName & VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.Name & "_neu"
+            strFi_TempConvRule = VM_Workspace.VM_FileSystem.DI_Rules.FullName & VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.Name & "_neu.xml"
             fid_TempConvRule = New FileInfo(strFi_TempConvRule)
 
             If Not (fid_TempConvRule.Exists) Then
+                FI_RenamedConvRule = fid_TempConvRule
                 strFI_Conv = fid_TempConvRule.FullName
             Else
                 ' The numbered names drop the "_neu" suffix, so an existing "X_neu" leads to "X1",
                 ' not "X_neu1".
                 For counter_Renaming = 1 To 1000
-                    strFI_RenamedConvRule = VM_Workspace.VM_FileSystem.DI_Rules.FullName & VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.Name & "" & CStr(counter_Renaming) & ""
+                    strFI_RenamedConvRule = VM_Workspace.VM_FileSystem.DI_Rules.FullName & VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.Name & "" & CStr(counter_Renaming) & ".xml"
                     ' Assigning the property raises PropertyChanged on every attempt. Afterwards
-                    ' it holds the last candidate checked, and it is not updated when the "_neu"
-                    ' name is free.
+                    ' it holds the last candidate checked.
                     FI_RenamedConvRule = New FileInfo(strFI_RenamedConvRule)
 
                     If Not (FI_RenamedConvRule.Exists) Then

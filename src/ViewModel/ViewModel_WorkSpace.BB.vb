@@ -28,11 +28,10 @@ Namespace ViewModel
                 Dim myValue As Object
 
                 ' The path comes from the value "message" under HKCU\Software. The application
-                ' folder is used only when that key cannot be opened. If the key opens but the
-                ' value is missing, the field keeps whatever path it held before.
+                ' folder is used when that key cannot be opened or the value is missing.
                 hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing Then
+                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
                     ' GetValue returns Nothing when the value does not exist, which the next check
                     ' relies on.
                     myValue = DirectCast(hklm_Software.GetValue("message"), Object)
@@ -75,8 +74,6 @@ Namespace ViewModel
                 Call LogMessage_AppendLine("DeserializeRenameConfigurationsFromDefaultXMLFile")
 
                 ' The path is resolved again on every load and stored in the field.
-                ' SerializeRenameConfigurationsToDefaultXMLFile writes to that stored path, so a
-                ' load must run before a save.
                 _sDefaultXMLConfigFile = Get_DefaultXMLConfigFile()
                 Dim FI_DefaultXMLConfigFile As System.IO.FileInfo = New System.IO.FileInfo(_sDefaultXMLConfigFile)
 
@@ -115,7 +112,7 @@ Namespace ViewModel
                 ' there are included.
                 Me._RenameConfigs = _VM_RenameConfigurations.GetRenameConfigs()
 
-                Me._RenameConfigs.XMLSerialize(Me._sDefaultXMLConfigFile)
+                Me._RenameConfigs.XMLSerialize(Get_DefaultXMLConfigFile())
 
                 ' A second copy goes to the configuration directory only when that directory
                 ' already exists. It is never created here.
@@ -159,12 +156,11 @@ Namespace ViewModel
                 Dim myValue As Object
                 hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing Then
+                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
                     myValue = DirectCast(hklm_Software.GetValue("message"), Object)
 
                     ' wenn value != null
                     If myValue IsNot Nothing Then
-                        ' Returns an empty string when the key opens but the value is missing.
                         nReturn = CStr(myValue & "\")
                     End If
                 Else
@@ -203,7 +199,7 @@ Namespace ViewModel
                 ' Registry
                 hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing Then
+                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
 
                     myValue = DirectCast(hklm_Software.GetValue("message"), Object)
 
@@ -314,7 +310,7 @@ Namespace ViewModel
 
                 hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing Then
+                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
 
                     myValue = DirectCast(hklm_Software.GetValue("message"), Object)
 
@@ -384,15 +380,20 @@ Namespace ViewModel
             Try
                 Dim sSettingsFile As String = GetDefaultXMLWorkspaceSettingsFile()
 
-                ' Written first to the default location, then copied into the workspace directory
-                ' if that directory exists.
+                ' Written first to the default location, then with the configurations as the
+                ' Class_Workspace that the start reads back into the workspace directory if that
+                ' directory exists.
                 Me._WorkspaceSettings.XMLSerialize(sSettingsFile)
 
                 ' The workspace directory is never created here. Without it, only the default file
                 ' is updated.
                 If Me.VM_FileSystem.DI_WorkSpace.Exists Then
 
-                    Me._WorkspaceSettings.XMLSerialize(Me.VM_FileSystem.FI_DefaultWorkSpace.FullName)
+                    Dim workspace As New Class_Workspace With {.WorkspaceSettings = Me._WorkspaceSettings}
+                    For Each Konfiguration In Me._VM_RenameConfigurations
+                        workspace.Configurations.Add(Konfiguration.Read_RenameConfig)
+                    Next
+                    workspace.XMLSerialize(Me.VM_FileSystem.FI_DefaultWorkSpace.FullName)
 
                 End If
 
