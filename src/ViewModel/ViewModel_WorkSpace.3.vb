@@ -262,6 +262,7 @@ Namespace ViewModel
                     ' This strips the extension from the full name. For example, "C:\cfg\lib.xml"
                     ' (14 characters) with ".xml" (4 characters) gives the first 10 characters,
                     ' "C:\cfg\lib".
+                    FoundFile = New System.IO.FileInfo(dlg.FileName)
                     Me._VM_WorkspaceSettings.ConfigLibraryName = FoundFile.FullName.Substring(0, Len(FoundFile.FullName) - Len(FoundFile.Extension))
 
                     ' Assigning the same object again raises no change, so setting Nothing first

@@ -109,16 +109,20 @@ Namespace ViewModel
             Try
 
                 ' The configurations are taken from the view model at save time, so unsaved edits
-                ' there are included.
+                ' there are included; the files get each one as it stands (Read_RenameConfig).
                 Me._RenameConfigs = _VM_RenameConfigurations.GetRenameConfigs()
+                Dim savedConfigs As New Class_Konfigurations
+                For Each Konfiguration In Me._VM_RenameConfigurations
+                    savedConfigs.Add(Konfiguration.Read_RenameConfig)
+                Next
 
-                Me._RenameConfigs.XMLSerialize(Get_DefaultXMLConfigFile())
+                savedConfigs.XMLSerialize(Get_DefaultXMLConfigFile())
 
                 ' A second copy goes to the configuration directory only when that directory
                 ' already exists. It is never created here.
                 If Me.VM_FileSystem.DI_Configurations.Exists Then
 
-                    Me._RenameConfigs.XMLSerialize(Me.VM_FileSystem.FI_DefaultConfigurations.FullName)
+                    savedConfigs.XMLSerialize(Me.VM_FileSystem.FI_DefaultConfigurations.FullName)
 
                 End If
 
