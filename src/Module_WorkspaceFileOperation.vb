@@ -104,19 +104,25 @@ Module Module_WorkspaceFileOperation
             MessageBox.Show(ex.Message, VM_WorkSpace.Localize.OpenDialog_Workspace_Title, MessageBoxButton.OK, MessageBoxImage.Exclamation)
         End Try
     End Function
+    ''' <summary>
+    ''' The workspace as it stands: its settings and each configuration as Read_RenameConfig gives it.
+    ''' </summary>
+    Public Function Read_Workspace(ByRef VM_WorkSpace As ViewModel.ViewModel_WorkSpace) As Class_Workspace
+        Dim workspace As New Class_Workspace With {.WorkspaceSettings = VM_WorkSpace.VM_WorkspaceSettings.WorkspaceSettings}
+        For Each Konfiguration In VM_WorkSpace.VM_RenameConfigurations
+            workspace.Configurations.Add(Konfiguration.Read_RenameConfig)
+        Next
+        Return workspace
+    End Function
+
     Public Function Save(ByRef VM_WorkSpace As ViewModel.ViewModel_WorkSpace) As Boolean
         Save = False
         Try
 
             Trace.WriteLine("Save " & Helper_NS.DateHelper.GetTime)
 
-            Dim workspace As New Class_Workspace
-            workspace.WorkspaceSettings = VM_WorkSpace.VM_WorkspaceSettings.WorkspaceSettings
             'Workspace Konfigurationen speichern:
-            For Each Konfiguration In VM_WorkSpace.VM_RenameConfigurations
-                Dim konfig = Konfiguration.Read_RenameConfig
-                workspace.Configurations.Add(konfig)
-            Next
+            Dim workspace As Class_Workspace = Read_Workspace(VM_WorkSpace)
             'Workspace XML speichern:
             workspace.XMLSerialize(VM_WorkSpace.VM_FileSystem.FI_DefaultWorkSpace.FullName)
             If Not String.Equals(workspace.WorkspaceSettings.Name, VM_WorkSpace.Localize.Header.StandardArbeitsbereich) Then
@@ -203,10 +209,7 @@ Module Module_WorkspaceFileOperation
                     VM_WorkSpace.VM_WorkspaceSettings.WorkspaceFullName = actualFile.FullName
 
                     'Arbeitsbereich neu schreiben:
-                    Dim workspace As New Class_Workspace With {.WorkspaceSettings = VM_WorkSpace.VM_WorkspaceSettings.WorkspaceSettings}
-                    For Each Konfiguration In VM_WorkSpace.VM_RenameConfigurations
-                        workspace.Configurations.Add(Konfiguration.Read_RenameConfig)
-                    Next
+                    Dim workspace As Class_Workspace = Read_Workspace(VM_WorkSpace)
                     ' The same workspace is written three times: the default file, a copy named
                     ' after the workspace in the workspace directory, and the file the user chose.
                     workspace.XMLSerialize(VM_WorkSpace.VM_FileSystem.FI_DefaultWorkSpace.FullName)

@@ -111,10 +111,7 @@ Namespace ViewModel
                 ' The configurations are taken from the view model at save time, so unsaved edits
                 ' there are included; the files get each one as it stands (Read_RenameConfig).
                 Me._RenameConfigs = _VM_RenameConfigurations.GetRenameConfigs()
-                Dim savedConfigs As New Class_Konfigurations
-                For Each Konfiguration In Me._VM_RenameConfigurations
-                    savedConfigs.Add(Konfiguration.Read_RenameConfig)
-                Next
+                Dim savedConfigs As Class_Konfigurations = Module_WorkspaceFileOperation.Read_Workspace(Me).Configurations
 
                 savedConfigs.XMLSerialize(Get_DefaultXMLConfigFile())
 
@@ -393,11 +390,7 @@ Namespace ViewModel
                 ' is updated.
                 If Me.VM_FileSystem.DI_WorkSpace.Exists Then
 
-                    Dim workspace As New Class_Workspace With {.WorkspaceSettings = Me._WorkspaceSettings}
-                    For Each Konfiguration In Me._VM_RenameConfigurations
-                        workspace.Configurations.Add(Konfiguration.Read_RenameConfig)
-                    Next
-                    workspace.XMLSerialize(Me.VM_FileSystem.FI_DefaultWorkSpace.FullName)
+                    Module_WorkspaceFileOperation.Read_Workspace(Me).XMLSerialize(Me.VM_FileSystem.FI_DefaultWorkSpace.FullName)
 
                 End If
 
