@@ -223,9 +223,6 @@ Namespace ViewModel
 
                 item = (Me(item_index))
                 result = Module_ConvertIDRule.Edit(item)
-                ' Writes the item back at the same index so the collection reports a change for
-                ' it, even though Edit received the same object.
-                Me(item_index) = item
 
                 ' Edit returns Nothing when nothing was applied. Only a returned rule is pushed to
                 ' the rename configurations.

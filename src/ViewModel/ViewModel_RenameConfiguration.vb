@@ -16,9 +16,10 @@ Partial Public Class ViewModel_RenameConfiguration
     Private _VM_Workspace As ViewModel_WorkSpace
 
     ''' <summary>
-    ''' An empty item with no configuration behind it.
+    ''' A new, empty configuration for the shared workspace.
     ''' </summary>
     Public Sub New()
+        Me.New(New BO.Class_Konfiguration, ViewModel_WorkSpace.Workspace, Nothing)
     End Sub
 
     ''' <summary>

@@ -331,7 +331,7 @@ Public Class ViewModel_RenameConfigurations
                                                                                   actViewModel_RenameConfiguration.EditMode = ViewModel_RenameConfiguration.ENUM_EDITMODE.ADD_NEW
                                                                                   ' Captured before Add and SelectedItem change, so a
                                                                                   ' cancel can return to the previous selection.
-                                                                                  Dim index As Integer = SelectedIndex
+                                                                                  Dim index As Integer = Me.IndexOf(SelectedItem)
                                                                                   ' The base name comes from the localized header. The
                                                                                   ' file system view model supplies a name not yet
                                                                                   ' taken.

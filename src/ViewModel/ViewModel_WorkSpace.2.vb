@@ -157,7 +157,7 @@ Namespace ViewModel
             Dim selectedIndex As Integer = -1
             Dim selectedIDIndex As Integer = -1
             Try
-                selectedIndex = VM_RenameConfigurations.SelectedIndex
+                selectedIndex = VM_RenameConfigurations.IndexOf(VM_RenameConfigurations.SelectedItem)
                 Dim existingRenameConfigurations As New List(Of ViewModel_ConvertRuleID)
 
                 'Loops through every Rule configuration and checks

@@ -33,6 +33,9 @@ Namespace Xceed.Wpf.AvalonDock
         Public Shared ReadOnly LayoutItemTemplateSelectorProperty As DependencyProperty = DependencyProperty.Register(
             NameOf(LayoutItemTemplateSelector), GetType(DataTemplateSelector), GetType(DockingManager), New PropertyMetadata(Nothing, AddressOf OnTemplateSelectorChanged))
 
+        Public Shared ReadOnly LayoutItemContainerStyleSelectorProperty As DependencyProperty = DependencyProperty.Register(
+            NameOf(LayoutItemContainerStyleSelector), GetType(StyleSelector), GetType(DockingManager), New PropertyMetadata(Nothing, AddressOf OnTemplateSelectorChanged))
+
         Public Shared ReadOnly LayoutUpdateStrategyProperty As DependencyProperty = DependencyProperty.Register(
             NameOf(LayoutUpdateStrategy), GetType(ILayoutUpdateStrategy), GetType(DockingManager), New PropertyMetadata(Nothing))
 
@@ -43,6 +46,7 @@ Namespace Xceed.Wpf.AvalonDock
         Private ReadOnly _tabs As New TabControl()
         Private ReadOnly _tabByContent As New Dictionary(Of LayoutContent, TabItem)
         Private ReadOnly _contentByItem As New Dictionary(Of Object, LayoutContent)
+        Private ReadOnly _layoutItemByContent As New Dictionary(Of LayoutContent, Controls.LayoutItem)
         Private _layout As LayoutRoot
         Private _updating As Boolean
 
@@ -102,6 +106,16 @@ Namespace Xceed.Wpf.AvalonDock
             End Get
             Set(value As DataTemplateSelector)
                 SetValue(LayoutItemTemplateSelectorProperty, value)
+            End Set
+        End Property
+
+        ''' <summary>Chooses the style of the layout item made for a source item.</summary>
+        Public Property LayoutItemContainerStyleSelector As StyleSelector
+            Get
+                Return DirectCast(GetValue(LayoutItemContainerStyleSelectorProperty), StyleSelector)
+            End Get
+            Set(value As StyleSelector)
+                SetValue(LayoutItemContainerStyleSelectorProperty, value)
             End Set
         End Property
 
@@ -172,6 +186,16 @@ Namespace Xceed.Wpf.AvalonDock
             Dim manager As DockingManager = DirectCast(d, DockingManager)
             Dim tab As TabItem = manager.FindTab(e.NewValue)
             If tab IsNot Nothing AndAlso manager._tabs.SelectedItem IsNot tab Then manager._tabs.SelectedItem = tab
+            manager.SyncLayoutItems()
+        End Sub
+
+        ''' <summary>The layout item of the active content is active and selected, all others are neither.</summary>
+        Private Sub SyncLayoutItems()
+            For Each item As Controls.LayoutItem In _layoutItemByContent.Values.ToList()
+                Dim isActive As Boolean = item.Model Is ActiveContent
+                item.SetCurrentValue(Controls.LayoutItem.IsActiveProperty, isActive)
+                item.SetCurrentValue(Controls.LayoutItem.IsSelectedProperty, isActive)
+            Next
         End Sub
 
         Private Sub OnTabSelectionChanged(sender As Object, e As SelectionChangedEventArgs)
@@ -263,6 +287,11 @@ Namespace Xceed.Wpf.AvalonDock
                         _tabs.Items.Remove(oldTab)
                         BindingOperations.ClearAllBindings(oldTab)
                         _tabByContent.Remove(content)
+                        Dim oldItem As Controls.LayoutItem = Nothing
+                        If _layoutItemByContent.TryGetValue(content, oldItem) Then
+                            BindingOperations.ClearAllBindings(oldItem)
+                            _layoutItemByContent.Remove(content)
+                        End If
                     End If
                 Next
 
@@ -272,7 +301,10 @@ Namespace Xceed.Wpf.AvalonDock
                         tab = CreateTab(wanted(index), madeForItems.Contains(wanted(index)))
                         _tabByContent(wanted(index)) = tab
                     End If
-                    If madeForItems.Contains(wanted(index)) Then tab.ContentTemplateSelector = LayoutItemTemplateSelector
+                    If madeForItems.Contains(wanted(index)) Then
+                        tab.ContentTemplateSelector = LayoutItemTemplateSelector
+                        StyleLayoutItem(wanted(index))
+                    End If
                     If index >= _tabs.Items.Count OrElse _tabs.Items(index) IsNot tab Then
                         _tabs.Items.Remove(tab)
                         _tabs.Items.Insert(index, tab)
@@ -289,6 +321,18 @@ Namespace Xceed.Wpf.AvalonDock
                 If _tabs.SelectedItem Is Nothing AndAlso _tabs.Items.Count > 0 Then _tabs.SelectedIndex = 0
                 PushSelectionToActiveContent()
             End If
+            SyncLayoutItems()
+        End Sub
+
+        ''' <summary>Makes the layout item of a source item's content, once, and gives it the selector's style.</summary>
+        Private Sub StyleLayoutItem(content As LayoutContent)
+            Dim item As Controls.LayoutItem = Nothing
+            If Not _layoutItemByContent.TryGetValue(content, item) Then
+                item = New Controls.LayoutItem(Me, content.Content)
+                _layoutItemByContent(content) = item
+            End If
+            Dim selector As StyleSelector = LayoutItemContainerStyleSelector
+            If selector IsNot Nothing AndAlso item.Style Is Nothing Then item.Style = selector.SelectStyle(content.Content, item)
         End Sub
 
         ''' <summary>A tab headed by the Title of the source item (or of the layout content) and showing the content.</summary>
