@@ -233,7 +233,7 @@ Public Class Class_ConvertRuleID
                         End If
                         'Falls es nur ein Match gibt
                         If mc.Count = 1 Then
-                            Dim NewText As String = sOldID.Replace(ActText, ActText & AppendString)
+                            Dim NewText As String = sOldID.Substring(0, m.Index + m.Length) & AppendString & sOldID.Substring(m.Index + m.Length)
                             If sOldID.Length - ActText.Length = CaptureIndex Then
                                 ConvertID = NewText
                             End If

@@ -200,9 +200,9 @@ Public Class Class_ConvertRuleTip
                 locTip.C -= 360
             End If
 
-            locTipID = "T" & locTip.T & "A" & locTip.A & "B" & locTip.B
+            locTipID = String.Format(Globalization.CultureInfo.InvariantCulture, "T{0}A{1}B{2}", locTip.T, locTip.A, locTip.B)
             If locTip.C <> -999 Then
-                locTipID &= "C" & locTip.C
+                locTipID &= String.Format(Globalization.CultureInfo.InvariantCulture, "C{0}", locTip.C)
             End If
 
         Catch ex As Exception

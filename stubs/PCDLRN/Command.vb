@@ -18,7 +18,8 @@
 '     machine=<machine>             LOADMACHINE: LoadMachineCommand.MachineName
 '     right=<expression>            flow control: the right side of the assignment
 '     text.<field>.<index>=<text>   GetText / PutText (field: ENUM_FIELD_TYPES number; 189 is a comment's text)
-'     expr.<field>.<index>=<expr>   GetExpression / SetExpression
+'                                   and GetExpression / SetExpression: a field has one value, so text and
+'                                   expression of the same field and index read and write this one key
 '     toggle.<field>.<index>=<n>    SetToggleString
 ' In the ID and in values, "\" is written "\\", "|" as "\p", CR as "\r" and LF as "\n".
 ' Other parts (unknown keys, parts without "=") are kept as they are, in their place, and a line
@@ -248,12 +249,12 @@ Namespace PCDLRN
 
         ''' <summary>The expression of this field, "" when it has none.</summary>
         Public Function GetExpression(field As ENUM_FIELD_TYPES, index As Integer) As String
-            Return GetField(FieldKey("expr", field, index))
+            Return GetField(FieldKey("text", field, index))
         End Function
 
         ''' <summary>Sets the expression of this field.</summary>
         Public Sub SetExpression(expression As String, field As ENUM_FIELD_TYPES, index As Integer)
-            SetField(FieldKey("expr", field, index), expression)
+            SetField(FieldKey("text", field, index), expression)
         End Sub
 
         ''' <summary>The value of a key=value part, "" when there is none.</summary>
