@@ -81,6 +81,7 @@ Module Module_WorkspaceFileOperation
                                 VM_WorkSpace._WorkspaceSettings = .WorkspaceSettings
                                 VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(.Configurations, VM_WorkSpace)
                                 VM_WorkSpace.VM_WorkspaceSettings = New ViewModel.ViewModel_WorkspaceSettings(.WorkspaceSettings, VM_WorkSpace)
+                                VM_WorkSpace.VM_DefaultMirrorSettings = New ViewModel.ViewModel_MirrorSettings(.WorkspaceSettings.DefaultMirrorSettings, VM_WorkSpace)
                             End With
                             ' _files is rebuilt to hold exactly the loaded configurations, in the
                             ' same order.

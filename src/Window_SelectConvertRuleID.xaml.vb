@@ -34,12 +34,12 @@ Public Class Window_SelectConvertRuleID
             ' appended directly after the quoted ID.
             Me.LayoutDocument_ConvertIDRule.Title = i_VM_Workspace.Localize.Title.Konvertierungsregel & CStr(" 'ID'") & _VM_Workspace.VM_EquallyNamedConvertID.VM_ConvertRuleInFileystem.Name
 
-            ' Setting index 0 on an empty list would point past its end. The first workspace rule
-            ' is selected only when at least one exists.
-            If _VM_Workspace.VM_EquallyNamedConvertID.VM_ListOfConvertRuleInWorkspace.Count > 0 Then
+            ' Index 0 holds the file-system rule, so the first workspace rule is index 1; it is
+            ' selected only when at least one exists.
+            If _VM_Workspace.VM_EquallyNamedConvertID.VM_ListOfConvertRuleInWorkspace.Count > 1 Then
 
                 ' Und setzen kontrolliert den Focus
-                _VM_Workspace.VM_EquallyNamedConvertID.VM_ListOfConvertRuleInWorkspace.SelectedIndex = 0
+                _VM_Workspace.VM_EquallyNamedConvertID.VM_ListOfConvertRuleInWorkspace.SelectedIndex = 1
 
             End If
 
@@ -74,6 +74,15 @@ Public Class Window_SelectConvertRuleID
 
         End Get
     End Property
+
+    ''' <summary>
+    ''' The version of the rule selected in the list.
+    ''' </summary>
+    Private Function SelectedConvertRule() As BussinessData.Class_ConvertRuleID
+        With i_VM_Workspace.VM_EquallyNamedConvertID.VM_ListOfConvertRuleInWorkspace
+            Return .Item(.SelectedIndex).ConvertRuleForID
+        End With
+    End Function
 
     ''' <summary>
     ''' Cancel button: records the choice, which the Closing handler evaluates.
@@ -142,9 +151,9 @@ Public Class Window_SelectConvertRuleID
 
                     result = OpenTaskDialog_KeepConvertRuleFromWorkspace(i_VM_Workspace)
 
-                    ' Index 0 keeps the workspace rule (rule two).
+                    ' Index 0 keeps the workspace rule selected in the list.
                     If result.CommandButtonResult = 0 Then
-                        i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID
+                        i_VM_Workspace.CurrentConvertRule = SelectedConvertRule()
                     Else
                         e.Cancel = True
                     End If
@@ -166,9 +175,9 @@ Public Class Window_SelectConvertRuleID
 
                         Trace.WriteLine(result.Result.ToString())
 
-                        ' The rule is made current first, so the new name below is applied to that
-                        ' rule object.
-                        i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID
+                        ' The rule selected in the list is made current first, so the new name
+                        ' below is applied to that rule object.
+                        i_VM_Workspace.CurrentConvertRule = SelectedConvertRule()
 
                         Dim NewName As String = i_VM_Workspace.VM_Differenzen.FI_RenamedConvRule.Name
 
