@@ -53,9 +53,6 @@ Namespace Global.PCDConnectNS
             ''' Lets go of PC-DMIS; PC-DMIS itself keeps running.
             ''' </summary>
             Public Sub DisconnectFromPCD()
-                If _PCD IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(_PCD) Then
-                    Runtime.InteropServices.Marshal.ReleaseComObject(_PCD)
-                End If
                 PCD = Nothing
             End Sub
 

@@ -216,39 +216,45 @@ Namespace ViewModel
             Dim workspaceSettingsFI As FileInfo
             Dim oldWorkspace As Class_Workspace
             Try
-                'Reads the directory info of the common application data folder to cache.
-                _DILogFile = New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) _
-                                               & "\PCD_RenameTool")
-                If Not DILogFile.Exists Then
-                    DILogFile.Create()
-                End If
-                errorLogFile = DILogFile.FullName & "\log.txt"
-                ' Collapses a doubled separator in case the folder path already ended with a
-                ' backslash.
-                errorLogFile = errorLogFile.Replace("\\", "\")
-                _FILogFile = New FileInfo(errorLogFile)
+                Try
+                    'Reads the directory info of the common application data folder to cache.
+                    _DILogFile = New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) _
+                                                   & "\PCD_RenameTool")
+                    If Not DILogFile.Exists Then
+                        DILogFile.Create()
+                    End If
+                    errorLogFile = DILogFile.FullName & "\log.txt"
+                    ' Collapses a doubled separator in case the folder path already ended with a
+                    ' backslash.
+                    errorLogFile = errorLogFile.Replace("\\", "\")
+                    _FILogFile = New FileInfo(errorLogFile)
 
-                'Creates a new log file and joins it to the trace output.
-                If FILogFile.Exists Then
-                    ' The log is deleted on every start, so it only ever holds the current
-                    ' session.
-                    FILogFile.Delete()
-                End If
-                ' The stream and listener are kept in module fields so they stay open for the
-                ' whole run. Every later Trace call writes to this file.
-                Module_GlobalDeclarations.m_FS = New FileStream(errorLogFile, FileMode.Create)
-                Module_GlobalDeclarations.m_TL = New TextWriterTraceListener(Module_GlobalDeclarations.m_FS)
-                Trace.Listeners.Add(Module_GlobalDeclarations.m_TL)
-                ' AutoFlush writes each trace line at once, so the log stays complete even if the
-                ' tool stops unexpectedly.
-                Trace.AutoFlush = True
+                    'Creates a new log file and joins it to the trace output.
+                    If FILogFile.Exists Then
+                        ' The log is deleted on every start, so it only ever holds the current
+                        ' session.
+                        FILogFile.Delete()
+                    End If
+                    ' The stream and listener are kept in module fields so they stay open for the
+                    ' whole run. Every later Trace call writes to this file.
+                    Module_GlobalDeclarations.m_FS = New FileStream(errorLogFile, FileMode.Create)
+                    Module_GlobalDeclarations.m_TL = New TextWriterTraceListener(Module_GlobalDeclarations.m_FS)
+                    Trace.Listeners.Add(Module_GlobalDeclarations.m_TL)
+                    ' AutoFlush writes each trace line at once, so the log stays complete even if the
+                    ' tool stops unexpectedly.
+                    Trace.AutoFlush = True
 
-                'Writes the log file name in the log file.
-                Trace.WriteLine("Log file: " & FILogFile.FullName)
+                    'Writes the log file name in the log file.
+                    Trace.WriteLine("Log file: " & FILogFile.FullName)
 
-                'Writes the date and time in the log file.
-                Trace.WriteLine(String.Format("Current date and time: {0}", DateHelper.GetDateAndTime()))
-                Trace.Flush()
+                    'Writes the date and time in the log file.
+                    Trace.WriteLine(String.Format("Current date and time: {0}", DateHelper.GetDateAndTime()))
+                    Trace.Flush()
+                Catch ex As Exception
+                    ' A log file that another running copy still holds is not taken over; the
+                    ' start goes on without it, so this copy's one-copy check still runs.
+                    MessageBox.Show(ex.Message, FormsNS.Forms_ErrorDescription.Error_InitializeWorkspace, MessageBoxButton.OK, MessageBoxImage.Warning)
+                End Try
 
                 Module_GlobalDeclarations.m_Res = New Localization.StringRes
                 _files.Clear()

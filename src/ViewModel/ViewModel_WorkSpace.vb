@@ -163,10 +163,6 @@ Partial Public Class ViewModel_WorkSpace
 #End Region
 
     ''' <summary>
-    ''' Shared access to the instance stored in _Workspace, which is Nothing until that field is
-    ''' assigned.
-    ''' </summary>
-    ''' <summary>
     ''' Built once by the ViewModelLocator; becomes the shared Workspace and is initialized before
     ''' the main window reads it.
     ''' </summary>
@@ -177,6 +173,10 @@ Partial Public Class ViewModel_WorkSpace
         InitializeWorkspace()
     End Sub
 
+    ''' <summary>
+    ''' Shared access to the instance stored in _Workspace, which is Nothing until that field is
+    ''' assigned.
+    ''' </summary>
     Public Shared ReadOnly Property Workspace As ViewModel_WorkSpace
         Get
             Return _Workspace
