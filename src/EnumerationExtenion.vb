@@ -16,15 +16,15 @@ Public Class EnumerationExtension
         Private Set(ByVal value As Type)
             If Me._enumType = value Then Return
 
-            ' Nullable(Of enum) passes this check because the underlying type is tested, but the
-            ' nullable type itself is stored.
+            ' Nullable(Of enum) is taken as its enum, which is what is stored, so ProvideValue
+            ' lists the enum's values.
             Dim enumType__1 As Type = If(Nullable.GetUnderlyingType(value), value)
 
             If enumType__1.IsEnum = False Then
                 Throw New ArgumentException("Type must be an Enum.")
             End If
 
-            Me._enumType = value
+            Me._enumType = enumType__1
         End Set
     End Property
 

@@ -125,6 +125,7 @@ Module Localization
                     ' The value is returned exactly as stored. A value that looks like a key, such
                     ' as ID_txt_Resource_42 in the gb file, is not looked up a second time.
                     value = Entry.Value.ToString
+                    myResXResourceReader.Close()
                     Return value
                 End If
             Loop

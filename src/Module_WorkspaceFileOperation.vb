@@ -7,7 +7,7 @@ Imports Helper_NS
 Module Module_WorkspaceFileOperation
     ''' <summary>
     ''' Offers to save the current workspace, then replaces it with an empty one under the default
-    ''' name. Returns False if the user cancels SaveAs or an error occurs.
+    ''' name. Returns False if the user cancels SaveAs, the save fails or an error occurs.
     ''' </summary>
     Public Function NewWorkspace(ByRef VM_WorkSpace As ViewModel.ViewModel_WorkSpace) As Boolean
         NewWorkspace = False
@@ -24,7 +24,8 @@ Module Module_WorkspaceFileOperation
                 ' A name that differs from the default means the workspace already has a name, so
                 ' a plain Save is enough. A default name has no file yet, so SaveAs asks for one.
                 If Not String.Equals(backupWorkspaceName, newName) Then
-                    Save(VM_WorkSpace)
+                    ' A failed save keeps the current workspace, as a cancelled SaveAs does.
+                    If Not Save(VM_WorkSpace) Then Exit Function
                 Else
                     ' If the user cancels the dialog, the current workspace is kept and nothing is
                     ' reset.

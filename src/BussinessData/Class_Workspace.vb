@@ -24,12 +24,13 @@ Public Class Class_Workspace
     End Sub
 
     Public Sub New(_Workspace As Class_Workspace)
-        
-        _WorkspaceSettings = New Class_WorkspaceSettings
+        ' Copying by value: the settings through their file form, the configurations one by one.
+        Dim XSer As New XmlSerializer(GetType(Class_WorkspaceSettings))
+        Dim Text As New StringWriter
+        XSer.Serialize(Text, _Workspace.WorkspaceSettings)
+        _WorkspaceSettings = CType(XSer.Deserialize(New StringReader(Text.ToString)), Class_WorkspaceSettings)
 
-        _Configurations = New Class_Konfigurations
-
-        _Workspace.DeepCopy()
+        _Configurations = New Class_Konfigurations(_Workspace.Configurations)
 
     End Sub
 

@@ -20,10 +20,10 @@ Public Class Converter_ParameterToObject
     Try
       If value IsNot Nothing Then
         locParam = parameter.ToString()
-        ' Only "Visibility" yields a result, which is the value through CBool. Any other parameter
-        ' gives Nothing.
+        ' Only "Visibility" yields a result: Visible for True, Collapsed for False. Any other
+        ' parameter gives Nothing.
         If locParam = "Visibility" Then
-          result = CBool(value)
+          result = If(CBool(value), Visibility.Visible, Visibility.Collapsed)
         Else
           result = Nothing
         End If
