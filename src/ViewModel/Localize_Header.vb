@@ -106,7 +106,7 @@ Public Class Localize_Header
 
     Public ReadOnly Property ArbeitsbereichNeu As String
         Get
-            ArbeitsbereichNeu = m_Res.Read_ResX(i_Language, "Neue IDKonvertierungsRegel")
+            ArbeitsbereichNeu = m_Res.Read_ResX(i_Language, "_Arbeitsbereich neu")
         End Get
     End Property
 

@@ -66,8 +66,8 @@ Namespace ViewModel
                     SelectedItemIndex -= 1
                 End If
 
-                ' An index beyond Count leaves SelectedItem unchanged.
-                If ItemsList.Count > SelectedItemIndex Then
+                ' An index beyond Count, or -1 for no selection, leaves SelectedItem unchanged.
+                If ItemsList.Count > SelectedItemIndex AndAlso SelectedItemIndex >= 0 Then
                     Dim listView As ListCollectionView
                     listView = TryCast(ItemsList, ListCollectionView)
                     If listView Is Nothing Then

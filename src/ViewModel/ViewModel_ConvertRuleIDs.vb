@@ -407,9 +407,10 @@ Namespace ViewModel
                     ' Checking the file name first skips deserializing files whose name is already
                     ' listed.
                     If Find_ByID(TheName, ReturnValue) Is Nothing Then
-                        ' A file that fails to load ends the whole scan. The rules gathered so far
-                        ' are still returned.
+                        ' A file that cannot be read as a rule is skipped after its message; the
+                        ' scan goes on with the next file.
                         Dim TheConvertIDRule As Class_ConvertRuleID = Class_ConvertRuleID.XmlDeserialize(TheFileInfo.FullName)
+                        If TheConvertIDRule Is Nothing Then Continue For
                         Dim theviewmodel_ConvertRuleID As New ViewModel_ConvertRuleID(TheConvertIDRule, VM_Workspace)
                         ' This check uses the name stored in the file, which may differ from the
                         ' file name.

@@ -379,7 +379,9 @@ Partial Public Class ViewModel_RenameConfiguration
         Try
             With RenameConfigDeepCopy
                 'Die Rename Konfiguration wird eins zu eins kopiert.
-                .ConvertRulesDimensionID = Me.ConvertRulesDimensionID
+                For Each ConvertRuleDimensionID In Me.ConvertRulesDimensionID
+                    .ConvertRulesDimensionID.Add(ConvertRuleDimensionID.DeepCopy)
+                Next
                 'Kopie der ConvertRules werden erzeugt.
                 .ConvertRulesFeatureID = New ObjectModel.ObservableCollection(Of BO.Class_ConvertRuleID)
                 ' Feature rules are read from VM_ConvertIDRules, not from the business list, so

@@ -67,14 +67,17 @@ Namespace ViewModel
                 VM_FileSystem.DI_ApplicationData = parentDI
 
                 'The existing of the ApplicationData directory will be checked and if
-                'not existing then it will be made.
+                'not existing then it will be made. It lies in the parent folder, e.g.
+                '"C:\Tools\Configurations\".
+                reference = renameToolDI & reference.Substring(1)
                 applicationDataDI = New DirectoryInfo(reference)
                 If Not applicationDataDI.Exists Then
                     applicationDataDI.Create()
-                    ' The parent folder is copied only when the Configurations folder is first
-                    ' created, so later starts keep whatever it already holds.
+                    ' The parent folder's files are copied only when the Configurations folder is
+                    ' first created, so later starts keep whatever it already holds; its
+                    ' subfolders, the tool's own among them, are not copied.
                     If parentDI.Exists Then
-                        DirectoryCopyExample.DirectoryCopy(renameToolDI, reference, True)
+                        DirectoryCopyExample.DirectoryCopy(renameToolDI, reference, False)
                     End If
                 End If
                 ' This replaces the parent folder stored above, so DI_ApplicationData ends up

@@ -66,10 +66,11 @@ Namespace ViewModel
                     If assignWindow.ShowDialog() = True Then
                         Workspace.Get_DefaultXMLConfigFile()
                         ' Only the entries marked in the dialog are appended to the workspace
-                        ' list.
+                        ' list and to RenameConfigs.
                         For Each configuration As ViewModel_RenameConfiguration In VM_AvailableRenameConfigurations
                             If configuration.IsMarkedToAddIt Then
                                 VM_RenameConfigurations.Add(configuration)
+                                RenameConfigs.Add(configuration.RenameConfiguration)
                             End If
                         Next
                     End If
