@@ -83,6 +83,8 @@ Module Module_MessprogrammeErstellen
                 Dim _Msg As String
 
                 i_VM_TextboxTimer = VM_Workspace.VM_StatusBar.TextBox_Timer
+                ' A run still in progress is left to finish; a second start does nothing.
+                If _AsyncWorker.IsBusy Then Return
                 ' A fresh worker is created for each run, and the handlers below are attached to
                 ' this instance.
                 _AsyncWorker = New BackgroundWorker

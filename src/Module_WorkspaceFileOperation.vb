@@ -78,6 +78,8 @@ Module Module_WorkspaceFileOperation
                         Dim workspace As Class_Workspace = Class_Workspace.XmlDeserialize(.FileName)
                         If workspace IsNot Nothing Then
                             With workspace
+                                ' The opened file is the one Save writes back to.
+                                .WorkspaceSettings.WorkspaceFullName = fileChosen.FullName
                                 VM_WorkSpace.RenameConfigs = .Configurations
                                 VM_WorkSpace._WorkspaceSettings = .WorkspaceSettings
                                 VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(.Configurations, VM_WorkSpace)

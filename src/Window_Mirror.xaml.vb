@@ -39,6 +39,10 @@ Public Class Window_Mirror
                 My.Settings.PartMirrorAxis = CInt(.PartMirrorAxis)
                 My.Settings.ReportMirrorOptions = CInt(.ReportMirrorOptions)
                 My.Settings.MachineMirrorAxis = CInt(.MachineMirrorAxis)
+                ' The switches and reference shown in this window are the ones read below.
+                My.Settings.cbx_UseReferencePP = .IsUseReferencePart
+                My.Settings.cbx_DontMirrorCAD = .IsDontMirrorCAD
+                My.Settings.LastUserSelectedReferencePP = .ReferencePartName
             End With
             My.Settings.Save()
 

@@ -155,9 +155,9 @@ Public Class Class_ConvertRuleID
         ' was set so far.
         ConvertID = sOldID
         Try
-            ' A missing pattern gives an empty ID rather than the old one.
-            If SearchPattern Is Nothing Then
-                ConvertID = String.Empty
+            ' A missing or empty pattern matches nothing: the old ID comes back unchanged.
+            If String.IsNullOrEmpty(SearchPattern) Then
+                ConvertID = sOldID
                 Exit Function
             End If
             Dim mReg As New Regex(SearchPattern)

@@ -428,6 +428,8 @@ Namespace ViewModel
             Catch ex As Exception
                 Trace.WriteLine("Error_MirrorThePP: " & ex.Message)
                 MessageBox.Show(ex.Message, Me.Localize.Text.TextBox_MessageBox_Attention, MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                ' Handed on, so the conversion does not go on with a program that was not mirrored.
+                Throw
             End Try
 
         End Sub

@@ -64,8 +64,11 @@ Namespace ViewModel
 
                 If l_result = MessageBoxResult.Yes Then
 
-                    ' Save current workspace settings
-                    Call Save(Me)
+                    ' Save current workspace settings; a failed save keeps the window open.
+                    If Not Save(Me) Then
+                        e.Cancel = True
+                        Exit Sub
+                    End If
 
                 End If
 

@@ -277,14 +277,15 @@ Partial Class ViewModel_WorkSpace
         Try
             ' Saving is optional; answering No restarts without saving the workspace.
             If MessageBox.Show(Me.Localize.Message.SaveWorkspace_Messagebox_Text, Me.Localize.Message.SaveWorkspace_Messagebox_Title, MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.Yes Then
-                Module_WorkspaceFileOperation.Save(Me)
+                ' A failed save keeps this copy running with its workspace.
+                If Not Module_WorkspaceFileOperation.Save(Me) Then Exit Sub
             End If
             ' The flag is set before Shutdown so it is already true while the application shuts
             ' down.
             ShutDownRequested = True
             ' The new instance is started before the current one exits, so both run for a short
-            ' time; the flag tells the new one not to close itself for that. If Save or this call
-            ' throws, the catch skips the shutdown and the application keeps running.
+            ' time; the flag tells the new one not to close itself for that. If this call throws,
+            ' the catch skips the shutdown and the application keeps running.
             My.Settings.IsRestartAfterShutdown = True
             My.Settings.Save()
             Process.Start(Application.ResourceAssembly.Location)
