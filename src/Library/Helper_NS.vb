@@ -31,12 +31,8 @@ Namespace Global.Helper_NS
             Next
 
             If copySubDirs Then
-                Dim destFullName As String = New DirectoryInfo(destDirName).FullName.TrimEnd(Path.DirectorySeparatorChar)
                 For Each subdir As DirectoryInfo In dir.GetDirectories()
-                    ' The destination may lie inside the source; it is not copied into itself.
-                    If Not String.Equals(subdir.FullName.TrimEnd(Path.DirectorySeparatorChar), destFullName, StringComparison.OrdinalIgnoreCase) Then
-                        DirectoryCopy(subdir.FullName, Path.Combine(destDirName, subdir.Name), True)
-                    End If
+                    DirectoryCopy(subdir.FullName, Path.Combine(destDirName, subdir.Name), True)
                 Next
             End If
         End Sub
