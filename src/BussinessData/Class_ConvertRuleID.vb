@@ -263,7 +263,6 @@ Public Class Class_ConvertRuleID
     End Function
 
     Public Function DeepCopy() As Class_ConvertRuleID
-        Dim Sample As Class_ConvertRuleID = CType(Me.MemberwiseClone, Class_ConvertRuleID)
         Return New Class_ConvertRuleID(Me)
     End Function
     'Raises the PropertyChanged event if needed.

@@ -135,9 +135,7 @@ Partial Public Class Class_ConvertRuleProbeName
     ''' language.
     ''' </summary>
     Public Function DeepCopy() As Class_ConvertRuleProbeName
-        Dim copyProbeName As Class_ConvertRuleProbeName = CType(Me.Clone(), Class_ConvertRuleProbeName)
-        Dim copyProbeName2 As New Class_ConvertRuleProbeName(Me)
-        Return copyProbeName2
+        Return New Class_ConvertRuleProbeName(Me)
     End Function
 End Class
 

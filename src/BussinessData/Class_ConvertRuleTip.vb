@@ -128,9 +128,7 @@ Public Class Class_ConvertRuleTip
 
 
     Private Function Get_MirroredTipID() As String
-        Dim locMirror_TipID As String = String.Empty
-
-        Return locMirror_TipID
+        Return String.Empty
     End Function
 
     Public Function Clone() As Object Implements ICloneable.Clone
@@ -139,7 +137,6 @@ Public Class Class_ConvertRuleTip
     End Function
 
     Public Function DeepCopy() As Class_ConvertRuleTip
-        Dim other = DirectCast(Me.MemberwiseClone, Class_ConvertRuleTip)
         Return New Class_ConvertRuleTip(Me)
     End Function
 

@@ -199,9 +199,8 @@ Public Class Class_Konfiguration
         Return Me.MemberwiseClone()
     End Function
 
-    'MakroCopy with Cast 
+    'MakroCopy
     Public Function DeepCopy() As Class_Konfiguration
-        Dim locKonfiguration = CType(Me.Clone(), Class_Konfiguration)
         ' The copy constructor gives the copy its own lists and rule objects.
         Return New Class_Konfiguration(Me)
     End Function
@@ -278,9 +277,7 @@ Public Class Class_Konfiguration
     Default Public ReadOnly Property Item(ByVal propertyName As String) As String Implements System.ComponentModel.IDataErrorInfo.Item
         Get
             ' Method get called Mit PRopertyName string (literal) Address all desired properties
-            Dim ValidationMessage As String = Nothing
-
-            Return ValidationMessage ' Return string
+            Return Nothing
         End Get
     End Property
 

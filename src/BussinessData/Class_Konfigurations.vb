@@ -112,8 +112,6 @@ Public Class Class_Konfigurations
     ''' </summary>
     ''' <returns></returns>
     Public Function DeepCopy() As Class_Konfigurations
-        Dim other As Class_Konfigurations = DirectCast(Me.Clone(), Class_Konfigurations)
-
         Return New Class_Konfigurations(Me)
     End Function ' DeepCopy()
 #End Region

@@ -122,10 +122,6 @@ Public Class Class_TestID
     ''' Function for making deep copy
     ''' </summary>
     Public Function DeepCopy() As Class_TestID
-        ' Flat copy.
-        Dim obj As Class_TestID = CType(Me.Clone, Class_TestID)
-
-        ' Now make a deep copy.
         Return New Class_TestID(Me)
     End Function
 

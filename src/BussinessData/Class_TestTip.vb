@@ -46,7 +46,6 @@ Public Class Class_TestTip
         Return Me.MemberwiseClone
     End Function
     Public Function DeepCopy() As Class_TestTip
-        Dim other As Class_TestTip = CType(Me.MemberwiseClone, Class_TestTip)
         ' The copy keeps only ID and RenamedID and reloads the labels. It has no convert rule and
         ' no subscribers.
         Return New Class_TestTip(Me)

@@ -57,15 +57,12 @@ Public Class Class_Workspace
     End Property
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim obj As Object
         ' This is a shallow copy, so the clone shares the same settings and configuration objects
         ' as this instance.
-        obj = Me.MemberwiseClone()
-        Return obj
+        Return Me.MemberwiseClone()
     End Function
 
     Public Function DeepCopy() As Class_Workspace
-        Dim _Workspace As Class_Workspace = CType(Me.Clone, Class_Workspace)
         Return New Class_Workspace(Me)
     End Function
 

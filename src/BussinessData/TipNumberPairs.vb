@@ -125,7 +125,6 @@ Public Class TipNumberPairs
         Return Me.MemberwiseClone
     End Function
     Public Function DeepCopy() As TipNumberPairs
-        Dim othercopy As TipNumberPairs = CType(Me.MemberwiseClone, TipNumberPairs)
         ' Builds through the copy constructor, so the captions are re-read for the current
         ' language instead of copied.
         Return New TipNumberPairs(Me)
