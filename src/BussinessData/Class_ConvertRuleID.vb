@@ -193,9 +193,9 @@ Public Class Class_ConvertRuleID
                             If m.Index + LetterPair.Index - 1 < CharActText.Length Then
                                 ActPosition = m.Index + LetterPair.Index - 1
                                 ReplaceDirection = LetterPair.ReplaceDirection
-                                ' A direction of 0 swaps one way only: FirstLetter becomes
+                                ' OneWay swaps one way only: FirstLetter becomes
                                 ' SecondLetter, never the reverse.
-                                If ReplaceDirection = 0 Then
+                                If ReplaceDirection = ENUM_REPLACE_DIRECTION.OneWay Then
                                     If CharActText(ActPosition) = LetterPair.FirstLetter Then
                                         CharActText(ActPosition) = LetterPair.SecondLetter
                                     End If
