@@ -53,17 +53,17 @@ Module Module_MergeWorkspaceWithFileystem
             Dim messageHideDetails As String
 
 
-            messageMainInstruction = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(8676))
-            messageContent = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(8882))
-            CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9252))
-            CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9360))
+            messageMainInstruction = m_Res.Read_ResX(lang, LoadStringResource(8676))
+            messageContent = m_Res.Read_ResX(lang, LoadStringResource(8882))
+            m_Res.Read_ResX(lang, LoadStringResource(9252))
+            m_Res.Read_ResX(lang, LoadStringResource(9360))
 
-            Dim m_StringRes = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9588))
-            Dim m_StringResKeep = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9786))
+            Dim m_StringRes = m_Res.Read_ResX(lang, LoadStringResource(9588))
+            Dim m_StringResKeep = m_Res.Read_ResX(lang, LoadStringResource(9786))
 
-            messageShowDetails = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9894))
-            messageHideDetails = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(9992))
-            messageExpandedInfo = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(10090))
+            messageShowDetails = m_Res.Read_ResX(lang, LoadStringResource(9894))
+            messageHideDetails = m_Res.Read_ResX(lang, LoadStringResource(9992))
+            messageExpandedInfo = m_Res.Read_ResX(lang, LoadStringResource(10090))
 
 
             ' With cancellation off and no common buttons, Esc and the close box can't dismiss the
@@ -146,17 +146,17 @@ Module Module_MergeWorkspaceWithFileystem
             Dim messageHideDetails As String
 
 
-            messageMainInstruction = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(5456))
-            messageContent = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(5658))
-            CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6030))
-            CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6182))
+            messageMainInstruction = m_Res.Read_ResX(lang, LoadStringResource(5456))
+            messageContent = m_Res.Read_ResX(lang, LoadStringResource(5658))
+            m_Res.Read_ResX(lang, LoadStringResource(6030))
+            m_Res.Read_ResX(lang, LoadStringResource(6182))
 
-            Dim m_StringRes = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6498))
-            Dim m_StringResAccept = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6704))
+            Dim m_StringRes = m_Res.Read_ResX(lang, LoadStringResource(6498))
+            Dim m_StringResAccept = m_Res.Read_ResX(lang, LoadStringResource(6704))
 
-            messageShowDetails = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6830))
-            messageHideDetails = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(6960))
-            messageExpandedInfo = CType(m_Res, Localization.StringRes).Read_ResX(lang, LoadStringResource(7096))
+            messageShowDetails = m_Res.Read_ResX(lang, LoadStringResource(6830))
+            messageHideDetails = m_Res.Read_ResX(lang, LoadStringResource(6960))
+            messageExpandedInfo = m_Res.Read_ResX(lang, LoadStringResource(7096))
 
 
             options.AllowDialogCancellation = False

@@ -22,13 +22,13 @@ Public Class Class_TestID
 
 
     Public Sub New()
-        LocTestIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "Test ID")
-        LocConvertedIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "TestID")
+        LocTestIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "Test ID")
+        LocConvertedIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "TestID")
     End Sub
 
     Public Sub New(ConvertRuleID As Class_ConvertRuleID)
-        LocTestIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "Test ID")
-        LocConvertedIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "TestID")
+        LocTestIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "Test ID")
+        LocConvertedIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "TestID")
 
         i_ConvertRuleID = ConvertRuleID
     End Sub
@@ -38,8 +38,8 @@ Public Class Class_TestID
     ''' The field is set directly, so no PropertyChanged is raised during construction.
     ''' </summary>
     Public Sub New(LocTestID As String)
-        LocTestIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "Test ID")
-        LocConvertedIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "TestID")
+        LocTestIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "Test ID")
+        LocConvertedIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "TestID")
 
         _ID = LocTestID
     End Sub
@@ -49,8 +49,8 @@ Public Class Class_TestID
     ''' reference stays unset.
     ''' </summary>
     Public Sub New(LocTestID As Class_TestID)
-        LocTestIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "Test ID")
-        LocConvertedIDText = CType(m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "TestID")
+        LocTestIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "Test ID")
+        LocConvertedIDText = m_Res.Read_ResX(My.Settings.SelectedLanguage, "TestID")
 
         With Me
             _ID = LocTestID.ID
