@@ -326,7 +326,7 @@ Module Module_MessprogrammeErstellen
                                 cmd = LocCommands.CurrentCommand
                                 cmd.Prev()
                                 LocCommands.InsertionPointAfter(cmd)
-                                cmd = LocCommands.Add(CType(170, OBTYPE), True)
+                                cmd = LocCommands.Add(OBTYPE.Comment, True)
                                 ' The inserted comment gets the same arm as the converted tip
                                 ' command. The slave arm is checked first.
                                 If _ConvertedTipCommand.ConvertedCmd.SlaveArm Then
@@ -334,13 +334,13 @@ Module Module_MessprogrammeErstellen
                                 ElseIf _ConvertedTipCommand.ConvertedCmd.MasterArm Then
                                     cmd.SetMasterArm()
                                 End If
-                                cmd.SetToggleString(4, CType(190, ENUM_FIELD_TYPES), 0)
-                                cmd.SetToggleString(1, CType(165, ENUM_FIELD_TYPES), 0)
+                                cmd.SetToggleString(4, ENUM_FIELD_TYPES.Field190, 0)
+                                cmd.SetToggleString(1, ENUM_FIELD_TYPES.Field165, 0)
 
                                 For Each Comment As String In _ConvertedTipCommand.Comments
                                     cmd.PutText(
                                                 Comment,
-                                                CType(189, ENUM_FIELD_TYPES),
+                                                ENUM_FIELD_TYPES.CommentText,
                                                 _ConvertedTipCommand.Comments.IndexOf(Comment) + 1)
                                 Next
                             End If
@@ -527,7 +527,7 @@ Module Module_MessprogrammeErstellen
             Dim _NewID As String
 
             Dim _Parent = cmd.Parent
-            If CInt(cmd.Type) = 752 Then
+            If cmd.Type = OBTYPE.Group Then
                 If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
                     If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
                         ' Each Group rule receives the ID produced by the rule before it, so the
@@ -555,9 +555,9 @@ Module Module_MessprogrammeErstellen
                         For Each ConvertRuleID As ViewModel_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules
                             Dim SearchIDRule As Class_ConvertRuleID
                             SearchIDRule = ConvertRuleID.Read_ConvertRuleID()
-                            ' A TargetCommand of 0 or Dimension converts the right side of the
+                            ' A TargetCommand of Feature or Dimension converts the right side of the
                             ' expression. Label rules convert the command ID instead.
-                            If CInt(SearchIDRule.TargetCommand) = 0 OrElse
+                            If SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Feature OrElse
                                SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Dimension Then
 
 
@@ -631,9 +631,9 @@ Module Module_MessprogrammeErstellen
                                 Dim SearchIDRule As Class_ConvertRuleID
                                 SearchIDRule = ConvertRuleID.Read_ConvertRuleID
 
-                                ' Only rules with TargetCommand 0 apply to features. After
+                                ' Only rules with TargetCommand Feature apply to features. After
                                 ' renaming, the feature is recomputed.
-                                If CInt(SearchIDRule.TargetCommand) = 0 Then
+                                If SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Feature Then
                                     Dim _NewDimensionID As String = CStr(cmd.ID)
                                     _NewDimensionID = SearchIDRule.ConvertID(_NewDimensionID)
                                     cmd.ID = _NewDimensionID
@@ -678,10 +678,10 @@ Module Module_MessprogrammeErstellen
                                     _Count = 0
                                     Do
                                         _Count += 1
-                                        Kommentar = CStr(cmd.GetExpression(CType(189, ENUM_FIELD_TYPES), _Count))
+                                        Kommentar = CStr(cmd.GetExpression(ENUM_FIELD_TYPES.CommentText, _Count))
 
                                         If Kommentar = "" Then
-                                            Kommentar = CStr(cmd.GetText(CType(189, ENUM_FIELD_TYPES), _Count))
+                                            Kommentar = CStr(cmd.GetText(ENUM_FIELD_TYPES.CommentText, _Count))
                                         End If
 
                                         If _Count > 5 AndAlso Kommentar = "" Then
@@ -694,7 +694,7 @@ Module Module_MessprogrammeErstellen
                                         ' so the existing line stays unchanged.
                                         If Not String.IsNullOrWhiteSpace(_NewComment) Then
                                             'Konvertieren
-                                            cmd.SetExpression(_NewComment, CType(189, ENUM_FIELD_TYPES), _Count)
+                                            cmd.SetExpression(_NewComment, ENUM_FIELD_TYPES.CommentText, _Count)
                                             Trace.WriteLine(_NewComment)
                                         End If
                                     Loop
