@@ -103,7 +103,7 @@ Module Module_MessprogrammeErstellen
                     i_PPs = i_PCD.PartPrograms
                     ' The visibility is stored before the worker hides the application during
                     ' conversion.
-                    i_VM_Workspace.VM_WorkspaceSettings.WasPCDVisible = CBool(i_PCD.Visible)
+                    i_VM_Workspace.VM_WorkspaceSettings.WasPCDVisible = i_PCD.Visible
                     i_PP = i_PCD.ActivePartProgram
                     ' With no program open in the application, the part program chosen by Select
                     ' Part Program (kept in the workspace settings) is opened.
@@ -129,8 +129,6 @@ Module Module_MessprogrammeErstellen
 
                     ' The wait cursor is reset to the arrow in the completed handler.
                     i_VM_Workspace.Window_Main.Cursor = Cursors.Wait
-
-                    Dim _Dumy = My.Settings.SelectedLanguage
 
                     ' Start the asychron actions           
                     If _AsyncWorker.IsBusy Then
@@ -163,7 +161,7 @@ Module Module_MessprogrammeErstellen
         Get
             ' This depends on i_VM_Workspace, which is set only by MessprogrammeErstellen. Before
             ' that call it is Nothing and every Localize access fails.
-            Return CType(i_VM_Workspace, ViewModel_WorkSpace).Localize
+            Return i_VM_Workspace.Localize
         End Get
     End Property
 
@@ -190,7 +188,7 @@ Module Module_MessprogrammeErstellen
 
             ' The full name is read before CloseAll. CloseAll closes the program that i_PP refers
             ' to, and the name is needed for every later path.
-            i_VM_Workspace.VM_WorkspaceSettings.PartProgram = CStr(i_PP.FullName)
+            i_VM_Workspace.VM_WorkspaceSettings.PartProgram = i_PP.FullName
             i_PPs.CloseAll()
             ' The application stays hidden while files are copied. It is shown again before each
             ' program is converted and in the completed handler.
@@ -417,7 +415,7 @@ Module Module_MessprogrammeErstellen
                 _DispatcherTimer.Stop()
             End If
 
-            CType(i_VM_TextboxTimer, ViewModel_TextBoxProperties).Visibility = Visibility.Hidden
+            i_VM_TextboxTimer.Visibility = Visibility.Hidden
 
             ' The run ends with the result dialog: open the original or a converted program, or
             ' their folder.
@@ -435,7 +433,7 @@ Module Module_MessprogrammeErstellen
             If i_PCD IsNot Nothing Then
                 ' In every outcome, including errors, the application is made visible again. This
                 ' ignores the visibility stored in WasPCDVisible.
-                i_PCD.Visible = CBool(True)
+                i_PCD.Visible = True
             End If
 
             If i_VM_Workspace IsNot Nothing Then
@@ -528,7 +526,7 @@ Module Module_MessprogrammeErstellen
 
             Dim _Parent = cmd.Parent
             If cmd.Type = OBTYPE.Group Then
-                If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
+                If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
                     If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
                         ' Each Group rule receives the ID produced by the rule before it, so the
                         ' rules chain and their order changes the result. Any result is written,
@@ -545,7 +543,7 @@ Module Module_MessprogrammeErstellen
                 End If
 
             ElseIf cmd.IsFlowControl() Then
-                If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
+                If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
                     If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
 
                         ' These are the search patterns already applied to this command's right
@@ -571,7 +569,7 @@ Module Module_MessprogrammeErstellen
                                 If invalid = False Then
 
                                     LocCopyListOfSearchPattern.Add(SearchIDRule.SearchPattern)
-                                    Dim LocFlowCtrlCommand As FlowControlCmd = CType(cmd.FlowControlCommand, FlowControlCmd)
+                                    Dim LocFlowCtrlCommand As FlowControlCmd = cmd.FlowControlCommand
                                     Dim RightSide As String = LocFlowCtrlCommand.GetRightSideOfExpression
 
                                     ' An empty right side is not converted. The command is only
@@ -589,7 +587,7 @@ Module Module_MessprogrammeErstellen
                                 End If
                             ElseIf SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Label Then
                                 Dim _FlowControlCommand = cmd.FlowControlCommand
-                                Dim ConvertedRightSide As String = SearchIDRule.ConvertID(CStr(cmd.ID))
+                                Dim ConvertedRightSide As String = SearchIDRule.ConvertID(cmd.ID)
                                 If Not String.IsNullOrEmpty(ConvertedRightSide) Then
                                     cmd.ID = ConvertedRightSide
                                     cmd.ReDraw()
@@ -602,7 +600,7 @@ Module Module_MessprogrammeErstellen
             ElseIf cmd.IsActiveTip Then
 
                 Dim _ConvertRuleTip As Class_ConvertRuleTip = Nothing
-                If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameTipCommands Then
+                If i_VM_Workspace.VM_WorkspaceSettings.RenameTipCommands Then
                     'Get the convert-rule-class of the tipcommand
                     'and convert the tip id and re-add to cmd.id
                     If cmd.MasterArm AndAlso CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertRuleTip_Arm1 IsNot Nothing Then
@@ -623,7 +621,7 @@ Module Module_MessprogrammeErstellen
 
                 If cmd.IsFeature Then
 
-                    If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
+                    If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
 
 
                         If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
@@ -634,7 +632,7 @@ Module Module_MessprogrammeErstellen
                                 ' Only rules with TargetCommand Feature apply to features. After
                                 ' renaming, the feature is recomputed.
                                 If SearchIDRule.TargetCommand = ENUM_TARGET_PCDCOMMAND.Feature Then
-                                    Dim _NewDimensionID As String = CStr(cmd.ID)
+                                    Dim _NewDimensionID As String = cmd.ID
                                     _NewDimensionID = SearchIDRule.ConvertID(_NewDimensionID)
                                     cmd.ID = _NewDimensionID
                                     cmd.ReDraw()
@@ -646,7 +644,7 @@ Module Module_MessprogrammeErstellen
                     End If
 
                 ElseIf cmd.IsDimension Then
-                    If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
+                    If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
 
 
                         If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
@@ -655,8 +653,8 @@ Module Module_MessprogrammeErstellen
                                 ' For dimensions, the rule renames the ID of the dimension command
                                 ' object rather than cmd.ID.
                                 If ConvertRuleID.TargetCommand = ENUM_TARGET_PCDCOMMAND.Dimension Then
-                                    Dim LocDimensionCommand As DimensionCmd = CType(cmd.DimensionCommand, DimensionCmd)
-                                    Dim _NewDimensionID As String = CStr(LocDimensionCommand.ID)
+                                    Dim LocDimensionCommand As DimensionCmd = cmd.DimensionCommand
+                                    Dim _NewDimensionID As String = LocDimensionCommand.ID
                                     _NewDimensionID = ConvertRuleID.ConvertID(_NewDimensionID)
                                     LocDimensionCommand.ID = _NewDimensionID
                                     cmd.ReDraw()
@@ -668,7 +666,7 @@ Module Module_MessprogrammeErstellen
                 ElseIf cmd.IsComment Then
                     Dim _Count As Integer
                     Dim _NewComment As String
-                    If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameIDs Then
+                    If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
                         If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
                             For Each ConvertRuleID As Class_ConvertRuleID In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules.Select(Function(r) r.Read_ConvertRuleID)
 
@@ -678,10 +676,10 @@ Module Module_MessprogrammeErstellen
                                     _Count = 0
                                     Do
                                         _Count += 1
-                                        Kommentar = CStr(cmd.GetExpression(ENUM_FIELD_TYPES.CommentText, _Count))
+                                        Kommentar = cmd.GetExpression(ENUM_FIELD_TYPES.CommentText, _Count)
 
                                         If Kommentar = "" Then
-                                            Kommentar = CStr(cmd.GetText(ENUM_FIELD_TYPES.CommentText, _Count))
+                                            Kommentar = cmd.GetText(ENUM_FIELD_TYPES.CommentText, _Count)
                                         End If
 
                                         If _Count > 5 AndAlso Kommentar = "" Then
@@ -704,9 +702,9 @@ Module Module_MessprogrammeErstellen
 
                     End If
                 ElseIf cmd.IsLoadProbe Then
-                    Dim LocLoadProbe As LoadProbe = CType(cmd.LoadProbeCommand, LoadProbe)
-                    Dim ProbeFileName As String = CStr(LocLoadProbe.FileName)
-                    If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameProbeFiles AndAlso
+                    Dim LocLoadProbe As LoadProbe = cmd.LoadProbeCommand
+                    Dim ProbeFileName As String = LocLoadProbe.FileName
+                    If i_VM_Workspace.VM_WorkspaceSettings.RenameProbeFiles AndAlso
                        CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_LoadProbeConvertRules IsNot Nothing Then
                         For Each ConvertRuleProbeName As Class_ConvertRuleProbeName In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_LoadProbeConvertRules.ConvertRulesProbeName
                             Dim NewProbeName As String = String.Empty
@@ -724,9 +722,9 @@ Module Module_MessprogrammeErstellen
                         Next
                     End If
                 ElseIf cmd.IsLoadMachine Then
-                    Dim LocLoadMachine As LoadMachine = CType(cmd.LoadMachineCommand, LoadMachine)
-                    Dim MachineName As String = CStr(LocLoadMachine.MachineName)
-                    If CType(i_VM_Workspace, ViewModel_WorkSpace).VM_WorkspaceSettings.RenameVirtualMachines AndAlso
+                    Dim LocLoadMachine As LoadMachine = cmd.LoadMachineCommand
+                    Dim MachineName As String = LocLoadMachine.MachineName
+                    If i_VM_Workspace.VM_WorkspaceSettings.RenameVirtualMachines AndAlso
                        CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_LoadMachineConvertRules IsNot Nothing Then
                         For Each ConvertRuleMachineName As Class_ConvertRuleProbeName In CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_LoadMachineConvertRules.ConvertRulesLoadMachine
                             Dim NewMachineName As String = String.Empty
@@ -869,7 +867,7 @@ Module Module_MessprogrammeErstellen
                             ' the current session is never replaced.
                             If i_PCD.PartPrograms.Count = 0 Then
                                 'if one of the open button was clicked, open the related file
-                                i_PCD.PartPrograms.Open(CStr(FileAndFolder(result.CommandButtonResult.Value).FullName), "")
+                                i_PCD.PartPrograms.Open(FileAndFolder(result.CommandButtonResult.Value).FullName, "")
                             End If
                         End If
                     End If
