@@ -5,7 +5,7 @@ Option Strict On
 Namespace PCDLRN
 
     ''' <summary>The kind of a command, as a number.</summary>
-    ''' <remarks>The program tests Command.Type = 752 for groups and adds commands of type 170 as
+    ''' <remarks>The program tests Command.Type for groups (752) and adds commands of type 170 as
     ''' comments. Every other line has the type 0 in this stand-in, or the number its keyword
     ''' gives (see Command.vb).</remarks>
     Public Enum OBTYPE
@@ -25,9 +25,9 @@ Namespace PCDLRN
 
     ''' <summary>An axis to mirror across.</summary>
     ''' <remarks>Numbered from 0 in the order the program lists them; My.Settings stores them as
-    ''' Integer (Window_Mirror.xaml.vb:36-38). PAXISY is the same value as Y_AXIS: the program's
-    ''' default rule uses PAXISY and calls it "Y" (BussinessData/Class_MirrorRule.vb:38-45), and the
-    ''' mirrored file name (ViewModel_MirrorSettings.vb:246-248) knows only X_AXIS, Y_AXIS and
+    ''' Integer (Window_Mirror.xaml.vb). PAXISY is the same value as Y_AXIS: the program's
+    ''' default rule uses PAXISY and calls it "Y" (BussinessData/Class_MirrorRule.vb), and the
+    ''' mirrored file name (ViewModel_MirrorSettings.vb) knows only X_AXIS, Y_AXIS and
     ''' Z_AXIS, so a separate value would leave the default rule without its axis letter. The
     ''' setting MachineMirrorAxis defaults to 1 (= Y_AXIS); PartMirrorAxis defaults to 2 (= Z_AXIS).</remarks>
     Public Enum PAXISTYPE
@@ -39,7 +39,7 @@ Namespace PCDLRN
 
     ''' <summary>What happens to the reporting when a program is mirrored.</summary>
     ''' <remarks>Numbered from 0 in the order the program lists them. RPT_MO_Copy (the default
-    ''' rule's option, Class_MirrorRule.vb:44) copies the reporting as it is, which is DontMirror;
+    ''' rule's option, Class_MirrorRule.vb) copies the reporting as it is, which is DontMirror;
     ''' the setting ReportMirrorOptions defaults to 1, the same value.</remarks>
     Public Enum RPT_MIRROR_OPT
         Mirror = 0
