@@ -18,9 +18,7 @@ Public Class Converter_EnumMatchToBooleanConverterEdit
         Dim targetValue As String = parameter.ToString()
 
         ' Matches by name text, ignoring case, so the parameter must be the enum member's name.
-        Dim isChecked As Boolean = checkValue.Equals(targetValue, StringComparison.InvariantCultureIgnoreCase)
-
-        Return isChecked
+        Return checkValue.Equals(targetValue, StringComparison.InvariantCultureIgnoreCase)
     End Function
 
     Public Function ConvertBack(ByVal value As Object, ByVal targetType As Type, ByVal parameter As Object, ByVal culture As CultureInfo) _

@@ -14,10 +14,6 @@ Public Class Converter_ItemsCountToVisibility
 
         Try
 
-            Dim L_Message As String = String.Empty
-            If Not parameter Is Nothing Then
-                L_Message = parameter.ToString()
-            End If
             If CType(value, Integer) > 0 Then
                 L_Visibility = Visibility.Visible
             End If

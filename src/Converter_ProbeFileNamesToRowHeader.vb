@@ -8,9 +8,7 @@ Public Class Converter_ProbeFileNamesToRowHeader
     ''' content.
     ''' </summary>
     Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.Convert
-        Dim L_RowHeader As Object = Nothing
-
-        Return L_RowHeader
+        Return Nothing
     End Function
 
     Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements IValueConverter.ConvertBack

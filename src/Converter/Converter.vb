@@ -76,9 +76,6 @@ Namespace Converter
         Implements System.Windows.Data.IMultiValueConverter
 
 
-        ''' <summary>
-        ''' Each Convert call creates a new theme instance. Nothing is cached between calls.
-        ''' </summary>
         Public Function Convert(values() As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements System.Windows.Data.IMultiValueConverter.Convert
             ' values(0)   Boolean   IsEditable
             ' values(1)   Integer   TipID
@@ -92,7 +89,6 @@ Namespace Converter
                     bIsEditable = CType(values(0), Boolean)
                     nID = CType(values(1), Integer)
                 Catch ex As Exception
-                    nResult = nResult
                     Return nResult
                 End Try
 
@@ -121,18 +117,18 @@ Namespace Converter
     Public Class Converter_EnumToAnyValue
         Implements System.Windows.Data.IValueConverter
 
+        ''' <summary>
+        ''' Each Convert call creates a new theme instance. Nothing is cached between calls.
+        ''' </summary>
         Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As CultureInfo) As Object Implements System.Windows.Data.IValueConverter.Convert
 
             Dim nValue As Object
-            Dim enumEntry As Object
 
             ' Anything that is not an ENUM_AVALONTHEME, including Nothing, returns
             ' Binding.DoNothing so the target keeps its current theme.
             If TypeOf value Is ENUM_AVALONTHEME Then
 
-                enumEntry = value
-
-                Select Case enumEntry
+                Select Case value
                     Case ENUM_AVALONTHEME.AERO
                         nValue = New Xceed.Wpf.AvalonDock.Themes.AeroTheme
 
