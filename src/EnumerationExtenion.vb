@@ -3,9 +3,9 @@ Imports System.Windows.Data
 Public Class EnumerationExtension
     Inherits System.Windows.Markup.MarkupExtension
 
-    Public Sub New(ByVal enumType__1 As Type)
-        If enumType__1 Is Nothing Then Throw New ArgumentNullException("enumType")
-        Me.EnumType = enumType__1
+    Public Sub New(ByVal enumType As Type)
+        If enumType Is Nothing Then Throw New ArgumentNullException("enumType")
+        Me.EnumType = enumType
     End Sub
     Private _enumType As Type
 
@@ -18,13 +18,13 @@ Public Class EnumerationExtension
 
             ' Nullable(Of enum) is taken as its enum, which is what is stored, so ProvideValue
             ' lists the enum's values.
-            Dim enumType__1 As Type = If(Nullable.GetUnderlyingType(value), value)
+            Dim storedType As Type = If(Nullable.GetUnderlyingType(value), value)
 
-            If enumType__1.IsEnum = False Then
+            If storedType.IsEnum = False Then
                 Throw New ArgumentException("Type must be an Enum.")
             End If
 
-            Me._enumType = enumType__1
+            Me._enumType = storedType
         End Set
     End Property
 
@@ -46,7 +46,7 @@ Public Class EnumerationExtension
         ' LocalizableDescriptionAttribute.
         Dim descriptionAttribute = TryCast(Me.EnumType.GetField(enumValue.ToString()).GetCustomAttributes(GetType(System.ComponentModel.DescriptionAttribute), False).FirstOrDefault(), System.ComponentModel.DescriptionAttribute)
 
-        Return If(descriptionAttribute Is Nothing, enumValue.ToString(), DirectCast(descriptionAttribute.Description, String))
+        Return If(descriptionAttribute Is Nothing, enumValue.ToString(), descriptionAttribute.Description)
         
     End Function
 
@@ -87,12 +87,12 @@ Public Class Converter_EnumToFriendlyName
             ' GetField returns Nothing when ToString is not a single member name, e.g. a flags
             ' combination like "A, B" or an undefined number like 5; these show as an empty
             ' string.
-            Dim name = value.GetType().GetField(value.ToString())
-            If name Is Nothing Then
+            Dim field = value.GetType().GetField(value.ToString())
+            If field Is Nothing Then
                 val = String.Empty
             Else
                 Dim attributeArray =
-                        CType(name.GetCustomAttributes(GetType(LocalizableDescriptionAttribute), False), LocalizableDescriptionAttribute())
+                        CType(field.GetCustomAttributes(GetType(LocalizableDescriptionAttribute), False), LocalizableDescriptionAttribute())
                 If attributeArray.Length > 0 Then
                     ' An attribute with an empty description falls back to the value name, the
                     ' same as having no attribute.
