@@ -7,16 +7,7 @@ Module Module_DateisystemImExlorerAnzeigen
 
             Trace.WriteLine(LoadStringResource(19914))
 
-            Dim DateipfadString As String
-
-            Select Case 1
-                Case 1
-
-
-                    DateipfadString = VM_Workspace.VM_FileSystem.DI_FileSystem.FullName
-
-                Case Else
-            End Select
+            Dim DateipfadString As String = VM_Workspace.VM_FileSystem.DI_FileSystem.FullName
 
 
             Dim startInfo As New System.Diagnostics.ProcessStartInfo()
