@@ -389,10 +389,7 @@ Module Localization
         ''' other than "de" or "gb"; Make_ResX throws before any other code could reach it.
         ''' </summary>
         Private Sub Localize_UserControl_IDRenameRules(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_IDRenameRules", "Umbenennungs-Regeln")
                     ' Trailing spaces in labels such as "Konvertiere Prefix: " are part of the
@@ -417,10 +414,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_UserControl_TipConvertRule(ByRef w As ResXResourceWriter, sLanguage As String)
 
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_ConvertTip", "Konvertiere Tip: ")
                     w.AddResource("ID_txt_TipConvertRule_02", "")
@@ -459,10 +453,7 @@ Module Localization
         ''' Adds the probe-scheme conversion texts for the given language.
         ''' </summary>
         Private Sub Localize_UserControl_LoadProbeConvertRule(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_ConvertProbe", "Konvertiere Tasterschema: ")
                     w.AddResource("ID_ttp_ConvertProbe_Rule001", "Von welchem Schema")
@@ -481,10 +472,7 @@ Module Localization
         ''' ID_txt_From in Localize_Hauptaktivitäten, so the two keys are not interchangeable.
         ''' </summary>
         Private Sub Localize_UserControl_LoadMachineConvertRule(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_LoadMachineConvertName", "Konvertiere Messmaschine: ")
                     w.AddResource("ID_txt_from", "von")
@@ -502,10 +490,7 @@ Module Localization
         ''' the others.
         ''' </summary>
         Private Sub Localize_UserControl_RenameConfiguration(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_AvailableRenameProfiles", "Verfügbare Profile")
                     w.AddResource("ID_txt_RenameConfigurations", "Profile")
@@ -530,10 +515,7 @@ Module Localization
         ''' Adds the texts of the setup configuration window.
         ''' </summary>
         Private Sub Localize_SetupConfigurationWindow(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_CreateSetupConfiguration", "Bitte konfigurieren Sie Ihr`e Standardprofil`e")
                     w.AddResource("ID_txt_InstalledTemplates", "Gefundene Software")
@@ -561,10 +543,7 @@ Module Localization
         ''' Translate WorkSpaceSettings
         ''' </summary>
         Private Sub Localize_WorkSpaceSettings(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_WorkSpaceSettings", "Einstellungen")
                     w.AddResource("ID_txt_Profiles", "Profile")
@@ -598,10 +577,7 @@ Module Localization
         ''' only if this helper is called on a writer before its Close.
         ''' </summary>
         Private Sub Localize_Hauptaktivitäten(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_ConvertorActivities", "Konveriergang einrichten")
                     w.AddResource("ID_txt_LoadMachineName", "Konvertiere Namen der Messmaschine: ")
@@ -681,10 +657,7 @@ Module Localization
         ''' have the same values in both files.
         ''' </summary>
         Private Sub Localize_Window_IDRule(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_wnd_title", "")
                     w.AddResource("ID_btn_close_wnd_title", "Close")
@@ -705,10 +678,7 @@ Module Localization
         ''' Menu -> all MenuItems
         ''' </summary>
         Private Sub Localize_MenuItems(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_mni_Parameter", "Einstellungen")
                     w.AddResource("ID_mni_Language", "Sprache")
@@ -735,10 +705,7 @@ Module Localization
         ''' Titles
         ''' </summary>
         Private Sub Localize_Title(ByRef w As ResXResourceWriter, sLanguage As String)
-            Dim Language As String
-            Language = sLanguage
-
-            Select Case Language
+            Select Case sLanguage
                 Case "de"
                     w.AddResource("ID_txt_Title_CoordinationMethod", "Koordinatensystem-Transformation")
                     w.AddResource("ID_txt_Title_LoadMachine", "Konvertiert -> <Get> Messmaschine ")
@@ -779,10 +746,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Buttons(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_btn_close_float_window", "x")
                         w.AddResource("ID_btn_Buttons_02", "Gefundene Software")
@@ -807,10 +771,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Header(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_txt_Header_01", "Formate anzeigen")
                         w.AddResource("ID_txt_Header_02", "Profile")
@@ -851,10 +812,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Text(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_txt_Language", "Sprache")
                         w.AddResource("ID_txt_akt", "Sprache akt. ")
@@ -911,10 +869,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Tooltip(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_ttp_Tooltip_01", "Standardprofile die hinzugefügt werden")
                         w.AddResource("ID_ttp_Language", "Sprache des Programms und der Meldungen")
@@ -967,10 +922,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Messages(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_msg_7601", "Sicher, dass Sie das Programm jetzt beenden willen" & vbCrLf & _
                                                   " " & vbCrLf & _
@@ -1027,10 +979,7 @@ Module Localization
         ''' </summary>
         Private Sub Localize_Activities(ByRef w As ResXResourceWriter, sLanguage As String)
             Try
-                Dim Language As String
-                Language = sLanguage
-
-                Select Case Language
+                Select Case sLanguage
                     Case "de"
                         w.AddResource("ID_txt_Activities_01", "")
                         w.AddResource("ID_txt_Activities_02", "3DM CAD-Export")
