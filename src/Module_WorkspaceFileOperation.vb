@@ -36,8 +36,8 @@ Module Module_WorkspaceFileOperation
                 End If
             End If
 
-            Dim workspace = New Class_Konfigurations()
-            VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(workspace, VM_WorkSpace)
+            Dim configurations = New Class_Konfigurations()
+            VM_WorkSpace.VM_RenameConfigurations = New ViewModel.ViewModel_RenameConfigurations(configurations, VM_WorkSpace)
             VM_WorkSpace.VM_RenameConfigurations.RenameConfigurations.Clear()
             VM_WorkSpace._files.Clear()
             ' An empty full name makes Save skip writing to a user-chosen file until SaveAs sets
@@ -159,8 +159,8 @@ Module Module_WorkspaceFileOperation
 
                 For Each rulesconfig In Konfiguration.VM_ConvertIDRules
                     Dim rulesFullName = VM_WorkSpace.VM_FileSystem.DI_Rules.FullName & rulesconfig.Name & ".xml"
-                    ' Same test as "= -1": write only paths not yet written.
-                    If Not savedRules.IndexOf(rulesFullName) <> -1 Then
+                    ' Write only paths not yet written.
+                    If savedRules.IndexOf(rulesFullName) = -1 Then
                         rulesconfig.Read_ConvertRuleID.XMLSerialize(rulesFullName)
                         savedRules.Add(rulesFullName)
                     End If
