@@ -38,9 +38,6 @@ Module Module_MergeWorkspaceWithFileystem
 
         Try
 
-            Dim message As String = String.Empty
-
-
             Dim options As New TaskDialogOptions
 
 
@@ -129,9 +126,6 @@ Module Module_MergeWorkspaceWithFileystem
         TDR = Nothing
 
         Try
-
-
-            Dim message As String = String.Empty
 
 
             Dim options As New TaskDialogOptions

@@ -16,7 +16,7 @@ Public Class UserControl_TipConversionRule
         Try
             m_Language = My.Settings.SelectedLanguage
         Catch ex As Exception
-            m_Language = String.Format("en-US")
+            m_Language = "en-US"
         End Try
         '' END Try to find language because application settings are sometime correupted (force binary serialization).
 
