@@ -27,7 +27,7 @@ Partial Public Class Class_ConvertRuleProbeName
     ''' probe names stay Nothing until set.
     ''' </summary>
     Public Sub New()
-        Me.pLocUnit()
+        Me.pLocInit()
         _LocWith = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_582")
         _LocReplace = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_040")
         _LocOriginalTipnumber = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_664")
@@ -35,7 +35,7 @@ Partial Public Class Class_ConvertRuleProbeName
     End Sub
 
     Public Sub New(ByVal OriginalProbeName As String, ByVal RenamedProbeName As String)
-        Me.pLocUnit()
+        Me.pLocInit()
         _LocWith = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_582")
         _LocReplace = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_040")
         _LocOriginalTipnumber = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_664")
@@ -48,7 +48,7 @@ Partial Public Class Class_ConvertRuleProbeName
     ''' Nothing throws a NullReferenceException in the With block.
     ''' </summary>
     Public Sub New(locConvertRuleProbeName As Class_ConvertRuleProbeName)
-        Me.pLocUnit()
+        Me.pLocInit()
         _LocWith = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_582")
         _LocReplace = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_040")
         _LocOriginalTipnumber = m_Res.Read_ResX(My.Settings.SelectedLanguage, "strRES_PDC_STR_664")
@@ -62,7 +62,7 @@ Partial Public Class Class_ConvertRuleProbeName
     ''' <summary>
     ''' Makes sure the language resources that the captions are read from exist.
     ''' </summary>
-    Private Sub pLocUnit()
+    Private Sub pLocInit()
         If m_Res Is Nothing Then m_Res = New Localization.StringRes
     End Sub
 

@@ -74,11 +74,9 @@ Namespace BussinessData
             End Set
         End Property
 
-        '函式 New()--函數()
         Public Sub New()
         End Sub
 
-        '函式 New(Class_ExchangeLetterPair)--函數(類 交換LetterPair)
         Public Sub New(LocExchangeLetterPair As Class_ExchangeLetterPair)
             ' Writes the backing fields directly, so no PropertyChanged is raised, and the
             ' captions are re-read rather than copied. A Nothing argument throws
@@ -97,12 +95,10 @@ Namespace BussinessData
             Return Me.MemberwiseClone()
         End Function
 
-        '函式 DeepCopy()--函數 
         Public Function DeepCopy() As Class_ExchangeLetterPair
             Return New Class_ExchangeLetterPair(Me)
         End Function
 
-        '函式 OnPropertyChanged(String)--函數(發生屬性改變(文字))
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
         Protected Overridable Sub OnPropertyChanged(ByVal propertyName As String)
             ' With no subscribers RaiseEvent does nothing, so no null check is needed.
