@@ -44,8 +44,7 @@ Public Class Class_ConvertRuleID
     ''' Letter pairs and test IDs are copied one by one, so edits to the copy's collections leave
     ''' the source untouched.
     ''' </summary>
-    Public Sub New(ByVal LocConvertID As Class_ConvertRuleID)
-        Dim LocConvertRule As Class_ConvertRuleID = LocConvertID
+    Public Sub New(ByVal LocConvertRule As Class_ConvertRuleID)
         _AppendString = LocConvertRule.AppendString
         For Each LetterPair As Class_ExchangeLetterPair In LocConvertRule.LetterPairs
             _LetterPairs.Add(LetterPair.DeepCopy)
