@@ -237,7 +237,7 @@ Public Class Class_Konfiguration
 
     Public Shared Function XmlDeserialize(ByVal Dateiname As String) As Class_Konfiguration
         Dim reader As XmlSerializer
-        Dim obj As Class_Konfiguration = Nothing
+        Dim konfiguration As Class_Konfiguration = Nothing
 
         reader = New XmlSerializer(GetType(Class_Konfiguration))
 
@@ -245,7 +245,7 @@ Public Class Class_Konfiguration
         Dim inFile As New System.IO.StreamReader(Dateiname)
 
         Try
-            obj = CType(reader.Deserialize(inFile), Class_Konfiguration)
+            konfiguration = CType(reader.Deserialize(inFile), Class_Konfiguration)
         Catch ex As Exception
             System.Windows.MessageBox.Show(ex.Message + vbCr + vbLf + "Bitte Anwendung neustarten und Problem erneut herbeiführen und analysieren!" + vbLf + vbCr +
                     """" + Dateiname, "Ausnahmefehler im Code", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Exclamation)
@@ -254,7 +254,7 @@ Public Class Class_Konfiguration
         End Try
 
         ' Returns Nothing when the XML cannot be read, so callers must check before use.
-        Return obj
+        Return konfiguration
 
     End Function
 
