@@ -132,8 +132,7 @@ Module Localization
 
             myResXResourceReader.Close()
 
-            value = ""
-            Return value
+            Return ""
         End Function
 
 

@@ -283,7 +283,6 @@ Public Class Class_ConvertRuleID
     ''' </summary>
     Default Public ReadOnly Property Item(ByVal propertyName As String) As String Implements IDataErrorInfo.Item
         Get
-            Dim s As String = Nothing
             Select Case propertyName
                 Case NameOf(Class_ConvertRuleID.SearchPattern)
                     If String.IsNullOrEmpty(SearchPattern) Then
@@ -291,9 +290,7 @@ Public Class Class_ConvertRuleID
                         Try
                             Dim mReg As New Regex(SearchPattern)
                         Catch ex As Exception
-                            s = "Einmaliger Expression Error"
-
-                            Return s
+                            Return "Einmaliger Expression Error"
                         End Try
                     End If
             End Select
