@@ -324,7 +324,7 @@ Module Module_MessprogrammeErstellen
                                 cmd = LocCommands.CurrentCommand
                                 cmd.Prev()
                                 LocCommands.InsertionPointAfter(cmd)
-                                cmd = LocCommands.Add(OBTYPE.Comment, True)
+                                cmd = LocCommands.Add(CType(170, OBTYPE), True)
                                 ' The inserted comment gets the same arm as the converted tip
                                 ' command. The slave arm is checked first.
                                 If _ConvertedTipCommand.ConvertedCmd.SlaveArm Then
@@ -332,13 +332,13 @@ Module Module_MessprogrammeErstellen
                                 ElseIf _ConvertedTipCommand.ConvertedCmd.MasterArm Then
                                     cmd.SetMasterArm()
                                 End If
-                                cmd.SetToggleString(4, ENUM_FIELD_TYPES.Field190, 0)
-                                cmd.SetToggleString(1, ENUM_FIELD_TYPES.Field165, 0)
+                                cmd.SetToggleString(4, CType(190, ENUM_FIELD_TYPES), 0)
+                                cmd.SetToggleString(1, CType(165, ENUM_FIELD_TYPES), 0)
 
                                 For Each Comment As String In _ConvertedTipCommand.Comments
                                     cmd.PutText(
                                                 Comment,
-                                                ENUM_FIELD_TYPES.CommentText,
+                                                CType(189, ENUM_FIELD_TYPES),
                                                 _ConvertedTipCommand.Comments.IndexOf(Comment) + 1)
                                 Next
                             End If
@@ -525,7 +525,7 @@ Module Module_MessprogrammeErstellen
             Dim _NewID As String
 
             Dim _Parent = cmd.Parent
-            If cmd.Type = OBTYPE.Group Then
+            If CInt(cmd.Type) = 752 Then
                 If i_VM_Workspace.VM_WorkspaceSettings.RenameIDs Then
                     If CType(VM_RenamConfig, ViewModel_RenameConfiguration).VM_ConvertIDRules IsNot Nothing Then
                         ' Each Group rule receives the ID produced by the rule before it, so the
@@ -676,10 +676,10 @@ Module Module_MessprogrammeErstellen
                                     _Count = 0
                                     Do
                                         _Count += 1
-                                        Kommentar = cmd.GetExpression(ENUM_FIELD_TYPES.CommentText, _Count)
+                                        Kommentar = cmd.GetExpression(CType(189, ENUM_FIELD_TYPES), _Count)
 
                                         If Kommentar = "" Then
-                                            Kommentar = cmd.GetText(ENUM_FIELD_TYPES.CommentText, _Count)
+                                            Kommentar = cmd.GetText(CType(189, ENUM_FIELD_TYPES), _Count)
                                         End If
 
                                         If _Count > 5 AndAlso Kommentar = "" Then
@@ -692,7 +692,7 @@ Module Module_MessprogrammeErstellen
                                         ' so the existing line stays unchanged.
                                         If Not String.IsNullOrWhiteSpace(_NewComment) Then
                                             'Konvertieren
-                                            cmd.SetExpression(_NewComment, ENUM_FIELD_TYPES.CommentText, _Count)
+                                            cmd.SetExpression(_NewComment, CType(189, ENUM_FIELD_TYPES), _Count)
                                             Trace.WriteLine(_NewComment)
                                         End If
                                     Loop

@@ -5,7 +5,7 @@ Option Strict On
 Namespace PCDLRN
 
     ''' <summary>The kind of a command, as a number.</summary>
-    ''' <remarks>The program tests Command.Type for groups (752) and adds commands of type 170 as
+    ''' <remarks>The program tests Command.Type = 752 for groups and adds commands of type 170 as
     ''' comments. Every other line has the type 0 in this stand-in, or the number its keyword
     ''' gives (see Command.vb).</remarks>
     Public Enum OBTYPE
