@@ -24,7 +24,7 @@ Namespace ViewModel
         ''' </summary>
         Public Sub New(ByVal SelectedLanguage As String)
 
-            ' One Try covers all cached reads, so a single missing key or failing cast stops every
+            ' One Try covers all cached reads, so a single missing key stops every
             ' read after it, not just its own. Add new cached reads inside this block; a read
             ' placed before the Try would let its exception escape the constructor.
             Try
@@ -33,64 +33,61 @@ Namespace ViewModel
 
                 'DEU: Tooltip für Button: Neue Rotationsregel hinzufügen
                 'ENG: Tooltip for button: Add new machine rule 
-                _Button_AddNewMachineRule = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_AddNewMachineRule"))
+                _Button_AddNewMachineRule = m_Res.Read_ResX(i_Language, "Button_AddNewMachineRule")
 
                 'DEU: Tooltip für Button: Gewählte Zeile löschen
                 'ENG: Tooltip for button: Remove selected line
-                _Button_RemoveMachineRule = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_RemoveMachineRule"))
+                _Button_RemoveMachineRule = m_Res.Read_ResX(i_Language, "Button_RemoveMachineRule")
 
-                ' DirectCast throws if m_Res is not a Localization.StringRes at run time. That
-                ' exception is caught below like any failed read, so every field from here on
-                ' stays Nothing.
-                _ChangeManager_Nennwert = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Nennwert")
-                _ChangeManager_AxisIsMissing = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_AxisIsMissing")
-                _ChangeManager_DimensionIsMissing = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_DimensionIsMissing")
-                _ChangeManager_Axis = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Axis")
-                _ChangeManager_TargCoord = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_TargCoord")
-                _ChangeManager_RTAxisIsMandatory = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_RTAxisIsMandatory")
+                _ChangeManager_Nennwert = m_Res.Read_ResX(i_Language, "ChangeManager_Nennwert")
+                _ChangeManager_AxisIsMissing = m_Res.Read_ResX(i_Language, "ChangeManager_AxisIsMissing")
+                _ChangeManager_DimensionIsMissing = m_Res.Read_ResX(i_Language, "ChangeManager_DimensionIsMissing")
+                _ChangeManager_Axis = m_Res.Read_ResX(i_Language, "ChangeManager_Axis")
+                _ChangeManager_TargCoord = m_Res.Read_ResX(i_Language, "ChangeManager_TargCoord")
+                _ChangeManager_RTAxisIsMandatory = m_Res.Read_ResX(i_Language, "ChangeManager_RTAxisIsMandatory")
 
-                _ChangeManager_Feature = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Feature")
-                _ChangeManager_Dimension = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Dimension")
-                _ChangeManager_Alignment = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Alignment")
-                _ChangeManager_NotSupportedFeature = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_NotSupportedFeature")
-                _ChangeManager_Nominal = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Nominal")
-                _ChangeManager_Current = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_Current")
-                _ChangeManager_TheoVector = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_TheoVector")
-                _ChangeManager_PlaneVector = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_PlaneVector")
-                _ChangeManager_ReportVector = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_ReportVector")
-                _ChangeManager_SlotVector = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "ChangeManager_SlotVector")
+                _ChangeManager_Feature = m_Res.Read_ResX(i_Language, "ChangeManager_Feature")
+                _ChangeManager_Dimension = m_Res.Read_ResX(i_Language, "ChangeManager_Dimension")
+                _ChangeManager_Alignment = m_Res.Read_ResX(i_Language, "ChangeManager_Alignment")
+                _ChangeManager_NotSupportedFeature = m_Res.Read_ResX(i_Language, "ChangeManager_NotSupportedFeature")
+                _ChangeManager_Nominal = m_Res.Read_ResX(i_Language, "ChangeManager_Nominal")
+                _ChangeManager_Current = m_Res.Read_ResX(i_Language, "ChangeManager_Current")
+                _ChangeManager_TheoVector = m_Res.Read_ResX(i_Language, "ChangeManager_TheoVector")
+                _ChangeManager_PlaneVector = m_Res.Read_ResX(i_Language, "ChangeManager_PlaneVector")
+                _ChangeManager_ReportVector = m_Res.Read_ResX(i_Language, "ChangeManager_ReportVector")
+                _ChangeManager_SlotVector = m_Res.Read_ResX(i_Language, "ChangeManager_SlotVector")
 
                 'DEU: Tooltip für Button: Neues Tipname / Tipnumber Paar hinzufügen
                 'ENG: Tooltip for button: Add new Tipname / Tipnumber pair 
-                _Button_AddNewTipnumberPair = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_AddNewTipnumberPair"))
+                _Button_AddNewTipnumberPair = m_Res.Read_ResX(i_Language, "Button_AddNewTipnumberPair")
 
                 'DEU: Tooltip für Button: Gewählte Zeile löschen
                 'ENG: Tooltip for button: Remove selected line
-                _Button_RemoveTipnumberPair = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_RemoveTipnumberPair"))
+                _Button_RemoveTipnumberPair = m_Res.Read_ResX(i_Language, "Button_RemoveTipnumberPair")
 
                 'DEU: Tooltip für Button: Neue Vorrichtungsregel hinzufügen
                 'ENG: Tooltip for button: Add new machine rule 
-                _Button_AddNewLoadProbeConvertRule = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_AddNewLoadProbeConvertRule"))
+                _Button_AddNewLoadProbeConvertRule = m_Res.Read_ResX(i_Language, "Button_AddNewLoadProbeConvertRule")
 
                 'DEU: Tooltip für Button: Gewählte Zeile löschen
                 'ENG: Tooltip for button: Remove selected line
-                _Button_RemoveLoadProbeConvertRule = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_RemoveLoadProbeConvertRule"))
+                _Button_RemoveLoadProbeConvertRule = m_Res.Read_ResX(i_Language, "Button_RemoveLoadProbeConvertRule")
 
                 'DEU: Tooltip für Button: Rotationsfreiheitsgrad in A einstellen
                 'ENG: Tooltip for button: Set rotation axis 
-                _NumericUpDownAxis_A = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NumericUpDownAxis_A"))
+                _NumericUpDownAxis_A = m_Res.Read_ResX(i_Language, "NumericUpDownAxis_A")
 
                 'DEU: Tooltip für Button: Rotationsfreiheitsgrad in B einstellen
                 'ENG: Tooltip for button: Set rotation axis 
-                _NumericUpDownAxis_B = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NumericUpDownAxis_B"))
+                _NumericUpDownAxis_B = m_Res.Read_ResX(i_Language, "NumericUpDownAxis_B")
 
                 'DEU: Tooltip für Button: Rotationsfreiheitsgrad in C einstellen
                 'ENG: Tooltip for button: Set rotation axis 
-                _NumericUpDownAxis_C = (DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NumericUpDownAxis_C"))
+                _NumericUpDownAxis_C = m_Res.Read_ResX(i_Language, "NumericUpDownAxis_C")
 
                 ' This is the last cached read, so it is the one most often left as Nothing when
                 ' any earlier key fails.
-                _OpenLogfile = DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "OpenLogfile") 'Button Tooltip
+                _OpenLogfile = m_Res.Read_ResX(i_Language, "OpenLogfile") 'Button Tooltip
 
             Catch ex As Exception
                 ' Only the exception text is shown, and at most one dialog per construction, since
@@ -124,7 +121,7 @@ Namespace ViewModel
         ''' </summary>
         Public ReadOnly Property NormteilHinzufügen As String
             Get
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NormteilHinzufügen") & vbCrLf
+                Return m_Res.Read_ResX(i_Language, "NormteilHinzufügen") & vbCrLf
             End Get
         End Property
 
@@ -133,7 +130,7 @@ Namespace ViewModel
         ''' </summary>
         Public ReadOnly Property NormteilBearbeiten As String
             Get
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NormteilBearbeiten") & vbCrLf
+                Return m_Res.Read_ResX(i_Language, "NormteilBearbeiten") & vbCrLf
             End Get
         End Property
 
@@ -143,7 +140,7 @@ Namespace ViewModel
         ''' </summary>
         Public ReadOnly Property NormteilEntfernen As String
             Get
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NormteilEntfernen")
+                Return m_Res.Read_ResX(i_Language, "NormteilEntfernen")
             End Get
         End Property
 
@@ -152,7 +149,7 @@ Namespace ViewModel
         ''' </summary>
         Public ReadOnly Property NormteileSpeichern As String
             Get
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NormteileSpeichern")
+                Return m_Res.Read_ResX(i_Language, "NormteileSpeichern")
             End Get
         End Property
 
@@ -160,7 +157,7 @@ Namespace ViewModel
             Get
                 ' Ends in vbCrLf, like NormteilHinzufügen. Dropping it shortens the returned text
                 ' by two characters and changes where any following text starts.
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "NormteileLaden") & vbCrLf
+                Return m_Res.Read_ResX(i_Language, "NormteileLaden") & vbCrLf
             End Get
         End Property
 
@@ -172,7 +169,7 @@ Namespace ViewModel
                 'DEU: Tooltip für Button: CSV Elemente überprüfen
                 'ENG: Tooltip for button: Check CSV-Elements
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "CSVElementeÜberprüfen")
+                Return m_Res.Read_ResX(i_Language, "CSVElementeÜberprüfen")
             End Get
         End Property
 
@@ -404,70 +401,70 @@ Namespace ViewModel
         Public ReadOnly Property IndexInPP_Tooltip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "IndexInPP_Tooltip")
+                Return m_Res.Read_ResX(i_Language, "IndexInPP_Tooltip")
             End Get
         End Property
 
         Public ReadOnly Property IndexInCSV_Tooltip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "IndexInCSV_Tooltip")
+                Return m_Res.Read_ResX(i_Language, "IndexInCSV_Tooltip")
             End Get
         End Property
 
         Public ReadOnly Property FeatureID_Tooltip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "FeatureID_Tooltip")
+                Return m_Res.Read_ResX(i_Language, "FeatureID_Tooltip")
             End Get
         End Property
 
         Public ReadOnly Property FeatureType_Tooltip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "FeatureType_Tooltip")
+                Return m_Res.Read_ResX(i_Language, "FeatureType_Tooltip")
             End Get
         End Property
 
         Public ReadOnly Property IsMarkedToWrite As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "IsMarkedToWrite")
+                Return m_Res.Read_ResX(i_Language, "IsMarkedToWrite")
             End Get
         End Property
 
         Public ReadOnly Property Button_AddNewConversionConfiguration As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_AddNewConversionConfiguration")
+                Return m_Res.Read_ResX(i_Language, "Button_AddNewConversionConfiguration")
             End Get
         End Property
 
         Public ReadOnly Property Button_RemoveSelectedConversionConfiguration As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_RemoveSelectedConversionConfiguration")
+                Return m_Res.Read_ResX(i_Language, "Button_RemoveSelectedConversionConfiguration")
             End Get
         End Property
 
         Public ReadOnly Property Button_CopySelectedConversionConfiguration As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_CopySelectedConversionConfiguration")
+                Return m_Res.Read_ResX(i_Language, "Button_CopySelectedConversionConfiguration")
             End Get
         End Property
 
         Public ReadOnly Property Button_LoadConfigurationFromFilesystem As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_LoadConfigurationFromFilesystem")
+                Return m_Res.Read_ResX(i_Language, "Button_LoadConfigurationFromFilesystem")
             End Get
         End Property
 
         Public ReadOnly Property Button_EditSelectedConversionConfiguration As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_EditSelectedConversionConfiguration")
+                Return m_Res.Read_ResX(i_Language, "Button_EditSelectedConversionConfiguration")
             End Get
         End Property
 
@@ -479,35 +476,35 @@ Namespace ViewModel
         Public ReadOnly Property Button_BearbeiteIDKonvertierungsregel As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_BearbeiteIDKonvertierungsregel")
+                Return m_Res.Read_ResX(i_Language, "Button_BearbeiteIDKonvertierungsregel")
             End Get
         End Property
 
         Public ReadOnly Property Button_ÖffneVorhandeneIDKonvertierungsregel As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_ÖffneVorhandeneIDKonvertierungsregel")
+                Return m_Res.Read_ResX(i_Language, "Button_ÖffneVorhandeneIDKonvertierungsregel")
             End Get
         End Property
 
         Public ReadOnly Property Button_KopiereIDKonvertierungsregel As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_KopiereIDKonvertierungsregel")
+                Return m_Res.Read_ResX(i_Language, "Button_KopiereIDKonvertierungsregel")
             End Get
         End Property
 
         Public ReadOnly Property Button_EntferneIDKonvertierungsregel As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_EntferneIDKonvertierungsregel")
+                Return m_Res.Read_ResX(i_Language, "Button_EntferneIDKonvertierungsregel")
             End Get
         End Property
 
         Public ReadOnly Property Button_HinzufügenIDKonvertierungsregel As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Button_HinzufügenIDKonvertierungsregel")
+                Return m_Res.Read_ResX(i_Language, "Button_HinzufügenIDKonvertierungsregel")
             End Get
         End Property
 
@@ -518,21 +515,21 @@ Namespace ViewModel
         Public ReadOnly Property Select_Language As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "Select_Language")
+                Return m_Res.Read_ResX(i_Language, "Select_Language")
             End Get
 
         End Property
         Public ReadOnly Property LanguageGerman_ToolTip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "LanguageGerman_ToolTip")
+                Return m_Res.Read_ResX(i_Language, "LanguageGerman_ToolTip")
             End Get
 
         End Property
         Public ReadOnly Property LanguageEnglish_ToolTip As String
             Get
 
-                Return DirectCast(m_Res, Localization.StringRes).Read_ResX(i_Language, "LanguageEnglish_ToolTip")
+                Return m_Res.Read_ResX(i_Language, "LanguageEnglish_ToolTip")
             End Get
 
         End Property
