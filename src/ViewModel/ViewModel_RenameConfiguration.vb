@@ -200,9 +200,9 @@ Partial Public Class ViewModel_RenameConfiguration
             ' rule, so edits here never change that default. The configuration keeps the same rule
             ' object. An existing mirror view model is kept as it is.
             If value AndAlso Me.VM_MirrorRule Is Nothing Then
-                Dim Machine = VM_Workspace.VM_DefaultMirrorSettings.DefaultMirrorRule.DeepCopy
-                Me._RenameConfiguration.MirrorRule = Machine
-                Me.VM_MirrorRule = New ViewModel_MirrorSettings(Machine, VM_Workspace)
+                Dim mirrorRule = VM_Workspace.VM_DefaultMirrorSettings.DefaultMirrorRule.DeepCopy
+                Me._RenameConfiguration.MirrorRule = mirrorRule
+                Me.VM_MirrorRule = New ViewModel_MirrorSettings(mirrorRule, VM_Workspace)
             ElseIf Not value And Not Me.VM_MirrorRule Is Nothing Then ' nulll mirror if set to false
                 Me.VM_MirrorRule = Nothing
             End If
@@ -212,20 +212,20 @@ Partial Public Class ViewModel_RenameConfiguration
 
     Public Property ConvertRuleTip_Arm1() As BO.Class_ConvertRuleTip
         Get
-            Return CType(Me._RenameConfiguration.ConvertRuleTip_Arm1, BO.Class_ConvertRuleTip)
+            Return Me._RenameConfiguration.ConvertRuleTip_Arm1
         End Get
         Set(value As BO.Class_ConvertRuleTip)
-            Me._RenameConfiguration.ConvertRuleTip_Arm1 = CType(value, BO.Class_ConvertRuleTip)
+            Me._RenameConfiguration.ConvertRuleTip_Arm1 = value
             OnPropertyChanged(NameOf(ConvertRuleTip_Arm1))
         End Set
     End Property
 
     Public Property ConvertRuleTip_Arm2() As BO.Class_ConvertRuleTip
         Get
-            Return CType(Me._RenameConfiguration.ConvertRuleTip_Arm2, BO.Class_ConvertRuleTip)
+            Return Me._RenameConfiguration.ConvertRuleTip_Arm2
         End Get
         Set(value As BO.Class_ConvertRuleTip)
-            Me._RenameConfiguration.ConvertRuleTip_Arm2 = CType(value, BO.Class_ConvertRuleTip)
+            Me._RenameConfiguration.ConvertRuleTip_Arm2 = value
             OnPropertyChanged(NameOf(ConvertRuleTip_Arm2))
         End Set
     End Property
