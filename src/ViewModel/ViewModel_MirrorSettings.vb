@@ -236,9 +236,7 @@ Namespace ViewModel
 
                 'PCDLRN.PAXISTYPE PartMirrorAxis
 
-                Dim PartMirrAxis As PCDLRN.PAXISTYPE = Me.PartMirrorAxis
-
-                Select Case PartMirrAxis
+                Select Case Me.PartMirrorAxis
                     Case PCDLRN.PAXISTYPE.X_AXIS : FileExension &= "_x" : Exit Select
                     Case PCDLRN.PAXISTYPE.Y_AXIS : FileExension &= "_y" : Exit Select
                     Case PCDLRN.PAXISTYPE.Z_AXIS : FileExension &= "_z" : Exit Select
@@ -247,20 +245,16 @@ Namespace ViewModel
 
                 'PCDLRN.RPT_MIRROR_OPT ReportMirrorOptions
 
-                Dim MirrOpt As PCDLRN.RPT_MIRROR_OPT = Me.ReportMirrorOptions
-
-                Select Case MirrOpt
-                    Case PCDLRN.RPT_MIRROR_OPT.Mirror : FileExension &= String.Concat("_MIRR") : Exit Select
-                    Case PCDLRN.RPT_MIRROR_OPT.DontMirror : FileExension &= String.Concat("_DONT_MIRR") : Exit Select
-                    Case PCDLRN.RPT_MIRROR_OPT.MirrorReporting : FileExension &= String.Concat("_MIRR_REPORT") : Exit Select
+                Select Case Me.ReportMirrorOptions
+                    Case PCDLRN.RPT_MIRROR_OPT.Mirror : FileExension &= "_MIRR" : Exit Select
+                    Case PCDLRN.RPT_MIRROR_OPT.DontMirror : FileExension &= "_DONT_MIRR" : Exit Select
+                    Case PCDLRN.RPT_MIRROR_OPT.MirrorReporting : FileExension &= "_MIRR_REPORT" : Exit Select
                 End Select
 
 
                 'PCDLRN.PAXISTYPE MachineMirrorAxis
 
-                Dim MachMirrorAxis As PCDLRN.PAXISTYPE = Me.MachineMirrorAxis
-
-                Select Case MachMirrorAxis
+                Select Case Me.MachineMirrorAxis
                     Case PCDLRN.PAXISTYPE.X_AXIS : FileExension &= "_x" : Exit Select
                     Case PCDLRN.PAXISTYPE.Y_AXIS : FileExension &= "_y" : Exit Select
                     Case PCDLRN.PAXISTYPE.Z_AXIS : FileExension &= "_z" : Exit Select
