@@ -202,13 +202,13 @@ Public Class ViewModel_FileSystem
             Dim sName As String = VM_Workspace.Localize.Header.NeueIDKonvertierungsRegel           'hier wird jeweils durchgezählt
             'This is workaround and not high performance
 
-            Dim vm_arr_ConvertIDRules_InWorkspace = New ViewModel_ConvertRuleIDs(VM_Workspace)
+            Dim workspaceConvertIDRules = New ViewModel_ConvertRuleIDs(VM_Workspace)
 
             'add all names to an new collectioin
             'So I can search for an unused name
-            For Each item As ViewModel_RenameConfiguration In VM_Workspace.VM_RenameConfigurations
-                For Each item2 As ViewModel_ConvertRuleID In item.VM_ConvertIDRules
-                    vm_arr_ConvertIDRules_InWorkspace.Add(item2)
+            For Each renameConfiguration As ViewModel_RenameConfiguration In VM_Workspace.VM_RenameConfigurations
+                For Each convertRule As ViewModel_ConvertRuleID In renameConfiguration.VM_ConvertIDRules
+                    workspaceConvertIDRules.Add(convertRule)
                 Next
             Next
 
@@ -218,8 +218,8 @@ Public Class ViewModel_FileSystem
                 Dim bFoundInWorkspace As Boolean
                 bFoundInWorkspace = False
 
-                For Each item2 As ViewModel_ConvertRuleID In vm_arr_ConvertIDRules_InWorkspace
-                    If String.Equals(item2.Name, sName) Then
+                For Each convertRule As ViewModel_ConvertRuleID In workspaceConvertIDRules
+                    If String.Equals(convertRule.Name, sName) Then
                         sName = retName & PCDrenameConstants.standardizedNumberAffix & (i + 1) & PCDrenameConstants.standardizedNumberSubfix
                         bFoundInWorkspace = True
                         Exit For
