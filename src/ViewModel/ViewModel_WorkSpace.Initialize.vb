@@ -18,7 +18,7 @@ Namespace ViewModel
             Dim parentDI As DirectoryInfo
             Dim applicationDataDI As DirectoryInfo
 
-            Dim Configurations() As String
+            Dim pathSegments() As String
 
             Dim fileSystemDI As String
             Dim fileSystemFolderDI As DirectoryInfo
@@ -36,7 +36,7 @@ Namespace ViewModel
 
             Dim index As Integer
             Dim indexMax As Integer
-            Dim reference As String
+            Dim applicationDataFolder As String
 
             Initialize_VM_Filesystem = False
             Try
@@ -44,20 +44,20 @@ Namespace ViewModel
                 renameToolDI = My.Computer.FileSystem.CurrentDirectory
 
                 'Declare the default application data folder of the rename tool.
-                reference = "\Configurations\"
+                applicationDataFolder = "\Configurations\"
 
                 'Split the current directory path of the rename tool and join
                 'the folder names again up to the parent folder.
-                Configurations = renameToolDI.Split("\"c)
+                pathSegments = renameToolDI.Split("\"c)
                 ' Joins every segment but the last, so the result is the parent folder with a
                 ' trailing backslash, e.g. "C:\Tools\RenameTool" gives "C:\Tools\". When the
                 ' current directory is a drive root like "C:\", the split ends in an empty segment
                 ' and the root itself is kept.
                 renameToolDI = String.Empty
-                indexMax = Configurations.Length - 2
+                indexMax = pathSegments.Length - 2
 
                 For index = 0 To indexMax
-                    renameToolDI = renameToolDI & Configurations(index) & "\"
+                    renameToolDI = renameToolDI & pathSegments(index) & "\"
                 Next
 
                 parentDI = New DirectoryInfo(renameToolDI)
@@ -69,21 +69,21 @@ Namespace ViewModel
                 'The existing of the ApplicationData directory will be checked and if
                 'not existing then it will be made. It lies in the parent folder, e.g.
                 '"C:\Tools\Configurations\".
-                reference = renameToolDI & reference.Substring(1)
-                applicationDataDI = New DirectoryInfo(reference)
+                applicationDataFolder = renameToolDI & applicationDataFolder.Substring(1)
+                applicationDataDI = New DirectoryInfo(applicationDataFolder)
                 If Not applicationDataDI.Exists Then
                     applicationDataDI.Create()
                     ' The parent folder's files are copied only when the Configurations folder is
                     ' first created, so later starts keep whatever it already holds; its
                     ' subfolders, the tool's own among them, are not copied.
                     If parentDI.Exists Then
-                        DirectoryCopyExample.DirectoryCopy(renameToolDI, reference, False)
+                        DirectoryCopyExample.DirectoryCopy(renameToolDI, applicationDataFolder, False)
                     End If
                 End If
                 ' This replaces the parent folder stored above, so DI_ApplicationData ends up
                 ' pointing at the Configurations folder.
                 VM_FileSystem.DI_ApplicationData = applicationDataDI
-                renameToolDI = reference
+                renameToolDI = applicationDataFolder
 
                 'The existing of the file system directory will be checked and if
                 'not existing then it will be made.
@@ -161,7 +161,7 @@ Namespace ViewModel
             Dim selectedIDIndex As Integer = -1
             Try
                 selectedIndex = VM_RenameConfigurations.IndexOf(VM_RenameConfigurations.SelectedItem)
-                Dim existingRenameConfigurations As New List(Of ViewModel_ConvertRuleID)
+                Dim existingIDRules As New List(Of ViewModel_ConvertRuleID)
 
                 'Loops through every Rule configuration and checks
                 'if there already is a ID rule with the same name.
@@ -183,27 +183,27 @@ Namespace ViewModel
                             ' searched.
                             IDConvertRule.IndexInRenameConfigurations = RenameConfigurationIndex
                             IDConvertRule.IndexInIDRules = IDConvertRuleIndex
-                            existingRenameConfigurations.Add(IDConvertRule)
+                            existingIDRules.Add(IDConvertRule)
                         End If
                     Next
                 Next
 
                 'Loops through every existing ID rule and replaces it with the new one.
-                For Each existingRenameConfiguration As ViewModel_ConvertRuleID In existingRenameConfigurations
+                For Each existingIDRule As ViewModel_ConvertRuleID In existingIDRules
                     targetCommand = Nothing
                     'Reads the target PCD command from the existing ID rule.
-                    targetCommand = VM_RenameConfigurations(existingRenameConfiguration.IndexInRenameConfigurations).VM_ConvertIDRules(existingRenameConfiguration.IndexInIDRules).TargetCommand
+                    targetCommand = VM_RenameConfigurations(existingIDRule.IndexInRenameConfigurations).VM_ConvertIDRules(existingIDRule.IndexInIDRules).TargetCommand
                     ' Read once per match, so each replaced slot gets its own new view model.
                     readConvertRuleID = VM_NewIDConvertRule.Read_ConvertRuleID()
-                    VM_RenameConfigurations(existingRenameConfiguration.IndexInRenameConfigurations).VM_ConvertIDRules(existingRenameConfiguration.IndexInIDRules) = New ViewModel_ConvertRuleID(readConvertRuleID, Me)
+                    VM_RenameConfigurations(existingIDRule.IndexInRenameConfigurations).VM_ConvertIDRules(existingIDRule.IndexInIDRules) = New ViewModel_ConvertRuleID(readConvertRuleID, Me)
 
                     'The selected rule keeps the target command of the new rule,
                     'every other rule keeps its former target command.
-                    If existingRenameConfiguration.IndexInRenameConfigurations = selectedIndex _
-                    AndAlso existingRenameConfiguration.IndexInIDRules = selectedIDIndex Then
+                    If existingIDRule.IndexInRenameConfigurations = selectedIndex _
+                    AndAlso existingIDRule.IndexInIDRules = selectedIDIndex Then
                         Trace.WriteLine("Create new Convert Rule.")
                     Else
-                        VM_RenameConfigurations(existingRenameConfiguration.IndexInRenameConfigurations).VM_ConvertIDRules(existingRenameConfiguration.IndexInIDRules).TargetCommand = targetCommand
+                        VM_RenameConfigurations(existingIDRule.IndexInRenameConfigurations).VM_ConvertIDRules(existingIDRule.IndexInIDRules).TargetCommand = targetCommand
                     End If
                 Next
                 Return True
