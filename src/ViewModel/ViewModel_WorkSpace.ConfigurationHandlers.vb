@@ -12,7 +12,7 @@ Namespace ViewModel
 
 #Region "Commands"
 
-        Private Sub ShowFilesystemInExplorer1()
+        Private Sub ShowFilesystemInExplorer()
             ' Errors are shown in a message box instead of leaving the command.
             Try
                 Module_DateisystemImExlorerAnzeigen.DateisystemImExlorerAnzeigen(Me)
@@ -21,7 +21,7 @@ Namespace ViewModel
             End Try
         End Sub
 
-        Private Sub ShowFilesystemInExplorer2()
+        Private Sub ShowFilesystemInExplorerForImport()
             Try
                 Module_DateisystemImExlorerAnzeigen.DateisystemImExlorerAnzeigen(Me)
             Catch ex As Exception
@@ -29,7 +29,7 @@ Namespace ViewModel
             End Try
         End Sub
 
-        Private Sub ShowFilesystemInExplorer3()
+        Private Sub ShowFilesystemInExplorerForExport()
             Try
                 Module_DateisystemImExlorerAnzeigen.DateisystemImExlorerAnzeigen(Me)
             Catch ex As Exception

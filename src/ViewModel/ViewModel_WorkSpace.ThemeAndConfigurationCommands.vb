@@ -92,7 +92,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemImExplorerAnzeigen As RelayCommand
         Get
             If _Command_DateisystemImExplorerAnzeigen Is Nothing Then
-                _Command_DateisystemImExplorerAnzeigen = New RelayCommand(AddressOf ShowFilesystemInExplorer1, Function() True)
+                _Command_DateisystemImExplorerAnzeigen = New RelayCommand(AddressOf ShowFilesystemInExplorer, Function() True)
             End If
             Return _Command_DateisystemImExplorerAnzeigen
         End Get
@@ -101,7 +101,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemImport As RelayCommand
         Get
             If _Command_DateisystemImport Is Nothing Then
-                _Command_DateisystemImport = New RelayCommand(AddressOf ShowFilesystemInExplorer2, Function() True)
+                _Command_DateisystemImport = New RelayCommand(AddressOf ShowFilesystemInExplorerForImport, Function() True)
             End If
             Return _Command_DateisystemImport
         End Get
@@ -110,7 +110,7 @@ Partial Class ViewModel_WorkSpace
     Public ReadOnly Property Command_DateisystemExport As RelayCommand
         Get
             If _Command_DateisystemExport Is Nothing Then
-                _Command_DateisystemExport = New RelayCommand(AddressOf ShowFilesystemInExplorer3, Function() True)
+                _Command_DateisystemExport = New RelayCommand(AddressOf ShowFilesystemInExplorerForExport, Function() True)
             End If
             Return _Command_DateisystemExport
         End Get
