@@ -604,21 +604,21 @@ Partial Public Class ViewModel_ConvertRuleID
         Return True
     End Function
     Private Sub SubRemoveLetterPair()
-        Dim TmpIndex As Integer
-        Dim TmpSelectedItem As Object
+        Dim selectedIndex As Integer
+        Dim nextSelection As Object
         ' The index is taken before Remove, while the item is still in the list. With nothing
         ' selected, IndexOf(Nothing) gives -1 and nothing is removed.
-        TmpIndex = Me.LetterPairs.IndexOf(Me.SelectedLetterPair)
+        selectedIndex = Me.LetterPairs.IndexOf(Me.SelectedLetterPair)
         If Not Me.SelectedLetterPair Is Nothing Then
             Me.ConvertRuleForID.LetterPairs.Remove(Me.SelectedLetterPair.ExchangeLetterPair)
             Me.LetterPairs.Remove(Me.SelectedLetterPair)
         End If
         ' The selected item is read after removal and is handed to Update_SelectedItem together
         ' with the old index. SelectedLetterPair is then set to whatever that call leaves in
-        ' TmpSelectedItem.
-        TmpSelectedItem = Me.SelectedLetterPair
-        Update_SelectedItem(TmpSelectedItem, Me.LetterPairs, TmpIndex)
-        Me.SelectedLetterPair = TmpSelectedItem
+        ' nextSelection.
+        nextSelection = Me.SelectedLetterPair
+        Update_SelectedItem(nextSelection, Me.LetterPairs, selectedIndex)
+        Me.SelectedLetterPair = nextSelection
     End Sub
 
     <XmlIgnore>
@@ -678,15 +678,15 @@ Partial Public Class ViewModel_ConvertRuleID
         Return True
     End Function
     Private Sub SubRemoveTestID()
-        Dim TmpIndex As Integer
-        Dim TmpSelectedItem As Object
+        Dim selectedIndex As Integer
+        Dim nextSelection As Object
         ' The index is read before removal for the same reason as in SubRemoveLetterPair. With
         ' nothing selected, Remove(Nothing) finds no item and the list stays unchanged.
-        TmpIndex = Me.TestIDs.IndexOf(Me.SelectedTestID)
+        selectedIndex = Me.TestIDs.IndexOf(Me.SelectedTestID)
         Me.TestIDs.Remove(Me.SelectedTestID)
-        TmpSelectedItem = Me.SelectedTestID
-        Update_SelectedItem(TmpSelectedItem, Me.TestIDs, TmpIndex)
-        Me.SelectedTestID = TmpSelectedItem
+        nextSelection = Me.SelectedTestID
+        Update_SelectedItem(nextSelection, Me.TestIDs, selectedIndex)
+        Me.SelectedTestID = nextSelection
     End Sub
 
     <XmlIgnore>

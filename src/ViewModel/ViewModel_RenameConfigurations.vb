@@ -397,9 +397,9 @@ Public Class ViewModel_RenameConfigurations
                                                                         RenameConfigurationsView.RemoveAt(index)
 
                                                                         UpdateView()
-                                                                        Dim ob2 As Object = SelectedItem
-                                                                        ViewModel_Base.Update_SelectedItem(ob2, RenameConfigurationsView, index)
-                                                                        SelectedItem = CType(ob2, ViewModel_RenameConfiguration)
+                                                                        Dim nextSelection As Object = SelectedItem
+                                                                        ViewModel_Base.Update_SelectedItem(nextSelection, RenameConfigurationsView, index)
+                                                                        SelectedItem = CType(nextSelection, ViewModel_RenameConfiguration)
 
                                                                         Trace.WriteLine("")
                                                                     Catch ex As Exception
@@ -456,9 +456,9 @@ Public Class ViewModel_RenameConfigurations
 
                                                                                      ' Runs whether or not anything was deleted, using
                                                                                      ' the index captured before deletion.
-                                                                                     Dim ob2 As Object = VM_RenameConfigurations.SelectedItem
-                                                                                     ViewModel_Base.Update_SelectedItem(ob2, VM_RenameConfigurations, index)
-                                                                                     VM_RenameConfigurations.SelectedItem = CType(ob2, ViewModel_RenameConfiguration)
+                                                                                     Dim nextSelection As Object = VM_RenameConfigurations.SelectedItem
+                                                                                     ViewModel_Base.Update_SelectedItem(nextSelection, VM_RenameConfigurations, index)
+                                                                                     VM_RenameConfigurations.SelectedItem = CType(nextSelection, ViewModel_RenameConfiguration)
 
 
                                                                                      Trace.WriteLine("")
