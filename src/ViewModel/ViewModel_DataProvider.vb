@@ -217,9 +217,7 @@ Public Class ViewModel_DataProvider
             Dim VM_WorkspaceSettings As ViewModel_WorkspaceSettings
             Dim M_WorkspaceSettings As BussinessData.Class_WorkspaceSettings
 
-            If True = True Then
-                M_WorkspaceSettings = New BussinessData.Class_WorkspaceSettings()
-            End If
+            M_WorkspaceSettings = New BussinessData.Class_WorkspaceSettings()
 
             ' This constructor call is outside the Try, so an exception here propagates to the
             ' caller.
