@@ -66,8 +66,7 @@ Namespace ViewModel
                 Update_ChangeStatus()
                 Compare_TwoConfigurations = IsDifferenceFound
             Catch ex As Exception
-                Dim message As String = ex.Message
-                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(ex.Message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 
@@ -86,8 +85,7 @@ Namespace ViewModel
                 End Select
                 Update_ChangeStatus = True
             Catch ex As Exception
-                Dim message As String = ex.Message
-                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(ex.Message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 
@@ -116,15 +114,12 @@ Namespace ViewModel
                         ' The file-name check runs first, and its message takes precedence over
                         ' the configuration's own validation of Name.
                         message = ValidateFilename(Name)
-                        Select Case True
-                            Case True
-                                If String.IsNullOrEmpty(message) = False Then
-                                    Return message
-                                Else
-                                    _RenameConfigurationOne.Name = Name
-                                    Return _RenameConfigurationOne(propertyName)
-                                End If
-                        End Select
+                        If String.IsNullOrEmpty(message) = False Then
+                            Return message
+                        Else
+                            _RenameConfigurationOne.Name = Name
+                            Return _RenameConfigurationOne(propertyName)
+                        End If
 
                     Case Else
                         Return _RenameConfigurationOne(propertyName)
@@ -148,8 +143,7 @@ Namespace ViewModel
                     End If
                 End If
             Catch ex As Exception
-                Dim message As String = ex.Message
-                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(ex.Message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
     End Class
@@ -267,28 +261,15 @@ Namespace ViewModel
         Function Refresh() As Boolean
             Refresh = False
             Try
-                Select Case True
-                    Case True
-                        TextBox_MainActivity.Refresh()
-                End Select
-                Select Case True
-                    Case True
-                        TextBox_Timer.Refresh()
-                End Select
-                Select Case True
-                    Case True
-                        TextBlock_Progress.Refresh()
-                End Select
-                Select Case True
-                    Case True
-                        ProgressBar.Refresh()
-                End Select
+                TextBox_MainActivity.Refresh()
+                TextBox_Timer.Refresh()
+                TextBlock_Progress.Refresh()
+                ProgressBar.Refresh()
 
                 Refresh = True
 
             Catch ex As Exception
-                Dim message As String = ex.Message
-                MessageBox.Show(message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                MessageBox.Show(ex.Message, Application.Current.Resources("MessageBox_Title_Error"), MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
         End Function
 
