@@ -27,10 +27,10 @@ Namespace ViewModel
     ''' The view model keeps the caller's collection itself, not a copy, so adding and removing
     ''' rules here edits the caller's list.
     ''' </summary>
-    Sub New(ByRef curConvertLoadMachineName As ObservableCollection(Of Class_ConvertRuleProbeName), _ViewModel_WorkSpace As ViewModel_WorkSpace)
+    Sub New(ByRef curConvertRulesProbeName As ObservableCollection(Of Class_ConvertRuleProbeName), _ViewModel_WorkSpace As ViewModel_WorkSpace)
         Try
             _VM_Workspace = _ViewModel_WorkSpace
-            _ConvertRulesProbeName = curConvertLoadMachineName
+            _ConvertRulesProbeName = curConvertRulesProbeName
         Catch ex As Exception
             MessageBox.Show(ex.Message, My.Resources.Global.Global.Message, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             Exit Sub
