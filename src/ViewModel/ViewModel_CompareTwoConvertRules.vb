@@ -30,7 +30,7 @@ Namespace ViewModel
             _ConvertRuleTwo = ConvertRuleTwo
             _VM_ConvertRuleOne = New ViewModel_ConvertRuleID(ConvertRuleOne, VM_TheWorkspace)
             _VM_ConvertRuleTwo = New ViewModel_ConvertRuleID(ConvertRuleTwo, VM_TheWorkspace)
-            Dim IsDifferent As Boolean = IsConfigOneEqualConfigTwo(ConvertRuleOne, ConvertRuleTwo)
+            Dim IsDifferent As Boolean = IsConfigOneDifferentFromConfigTwo(ConvertRuleOne, ConvertRuleTwo)
             Update_ChangeStatus()
             ' Letter-pair, rename type and append string differences set no flag; the result
             ' of the comparison reports them.
@@ -115,7 +115,7 @@ Namespace ViewModel
         ''' Flags are only ever set to True here and never cleared, so values from an earlier call
         ''' remain.
         ''' </summary>
-        Public Function IsConfigOneEqualConfigTwo(ByVal One As BussinessData.Class_ConvertRuleID, ByRef Two As BussinessData.Class_ConvertRuleID) As Boolean
+        Public Function IsConfigOneDifferentFromConfigTwo(ByVal One As BussinessData.Class_ConvertRuleID, ByRef Two As BussinessData.Class_ConvertRuleID) As Boolean
             Dim blnUpdate As Boolean = False
             Try
                 ' A count change ends the comparison at once. Letters, search pattern and rename
@@ -181,7 +181,7 @@ Namespace ViewModel
                 MessageBox.Show(ex.Message, "Exception found", MessageBoxButton.OK, MessageBoxImage.Exclamation)
 
             End Try
-            IsConfigOneEqualConfigTwo = blnUpdate
+            IsConfigOneDifferentFromConfigTwo = blnUpdate
         End Function
         Private Function Update_ChangeStatus() As Boolean
             Dim blnUpdate As Boolean = False
