@@ -15,8 +15,7 @@ Namespace ViewModel
         Public Sub New()
             ' Routes ServiceLocator.Current to SimpleIoc.Default, so Workspace resolves what is
             ' registered below.
-            Dim locatorProvider As New ServiceLocatorProvider(Function() SimpleIoc.Default)
-            ServiceLocator.SetLocatorProvider(locatorProvider)
+            ServiceLocator.SetLocatorProvider(Function() SimpleIoc.Default)
 
             If ViewModelBase.IsInDesignModeStatic Then
                 SimpleIoc.Default.Register(Of ViewModel_WorkSpace)()
