@@ -20,8 +20,6 @@ Public Class ViewModel_AvalonPaneSelectorStyle
     ''' </summary>
     Public Overrides Function SelectStyle(item As Object, container As DependencyObject) As Style
         If item IsNot Nothing Then
-            item.GetType()
-
             ' Cases are tested top to bottom, so the first type that matches decides the style.
             Select Case True
                 Case TypeOf item Is ViewModel_RenameConfigurations
