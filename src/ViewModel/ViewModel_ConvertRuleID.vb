@@ -308,12 +308,12 @@ Partial Public Class ViewModel_ConvertRuleID
     ''' </summary>
     Public Function IsIDAlreadyUseInWorkspaceOrFileystem() As Boolean
         Dim Anwser = False
-        Dim rules As ViewModel_ConvertRuleID
+        Dim rule As ViewModel_ConvertRuleID
         Try
             'Check workspace
-            For Each vm_renameconfig In Me.VM_Workspace.VM_RenameConfigurations
-                For Each rules In vm_renameconfig.VM_ConvertIDRules
-                    If Me.Name = rules.Name Then
+            For Each renameConfiguration In Me.VM_Workspace.VM_RenameConfigurations
+                For Each rule In renameConfiguration.VM_ConvertIDRules
+                    If Me.Name = rule.Name Then
                         Anwser = True
                         ' Exit Try leaves both loops and skips the file scan, because a match in
                         ' the workspace already decides the answer.
@@ -322,7 +322,6 @@ Partial Public Class ViewModel_ConvertRuleID
                 Next
             Next
             'Check filesystem
-            VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.xml")
             For Each file As System.IO.FileInfo In VM_Workspace.VM_FileSystem.DI_Rules.GetFiles("*.xml")
                 Dim FileNameNoExtension = file.Name.Substring(0, file.Name.Length - 4)
                 If Me.Name = FileNameNoExtension Then
