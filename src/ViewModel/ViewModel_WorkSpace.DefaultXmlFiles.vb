@@ -24,17 +24,17 @@ Namespace ViewModel
 
             Try
                 LogMessage_AppendLine("Get_DefaultXMLConfigFile")
-                Dim hklm_Software As Microsoft.Win32.RegistryKey
+                Dim hkcu_Software As Microsoft.Win32.RegistryKey
                 Dim myValue As Object
 
                 ' The path comes from the value "message" under HKCU\Software. The application
                 ' folder is used when that key cannot be opened or the value is missing.
-                hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
+                hkcu_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
+                If hkcu_Software IsNot Nothing AndAlso hkcu_Software.GetValue("message") IsNot Nothing Then
                     ' GetValue returns Nothing when the value does not exist, which the next check
                     ' relies on.
-                    myValue = DirectCast(hklm_Software.GetValue("message"), Object)
+                    myValue = hkcu_Software.GetValue("message")
 
                     ' wenn value != null
                     If myValue IsNot Nothing Then
@@ -153,12 +153,12 @@ Namespace ViewModel
             Try
                 Call LogMessage_AppendLine("Get_DefaultXMLWorkspaceDirectory")
 
-                Dim hklm_Software As Microsoft.Win32.RegistryKey
+                Dim hkcu_Software As Microsoft.Win32.RegistryKey
                 Dim myValue As Object
-                hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
+                hkcu_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
-                    myValue = DirectCast(hklm_Software.GetValue("message"), Object)
+                If hkcu_Software IsNot Nothing AndAlso hkcu_Software.GetValue("message") IsNot Nothing Then
+                    myValue = hkcu_Software.GetValue("message")
 
                     ' wenn value != null
                     If myValue IsNot Nothing Then
@@ -194,15 +194,15 @@ Namespace ViewModel
             Try
                 Call LogMessage_AppendLine("Get_DefaultXMLWorkspaceDirectory")
 
-                Dim hklm_Software As Microsoft.Win32.RegistryKey
+                Dim hkcu_Software As Microsoft.Win32.RegistryKey
                 Dim myValue As Object
 
                 ' Registry
-                hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
+                hkcu_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
+                If hkcu_Software IsNot Nothing AndAlso hkcu_Software.GetValue("message") IsNot Nothing Then
 
-                    myValue = DirectCast(hklm_Software.GetValue("message"), Object)
+                    myValue = hkcu_Software.GetValue("message")
 
                     If myValue IsNot Nothing Then
                         ' Builds the same path as GetDefaultXMLWorkspaceSettingsFile. Keep both in
@@ -306,14 +306,14 @@ Namespace ViewModel
                 Call LogMessage_AppendLine("Get_DefaultXMLWorkspaceDirectory")
 
                 Dim sSettingsFile As String = String.Empty
-                Dim hklm_Software As Microsoft.Win32.RegistryKey
+                Dim hkcu_Software As Microsoft.Win32.RegistryKey
                 Dim myValue As Object
 
-                hklm_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
+                hkcu_Software = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
 
-                If hklm_Software IsNot Nothing AndAlso hklm_Software.GetValue("message") IsNot Nothing Then
+                If hkcu_Software IsNot Nothing AndAlso hkcu_Software.GetValue("message") IsNot Nothing Then
 
-                    myValue = DirectCast(hklm_Software.GetValue("message"), Object)
+                    myValue = hkcu_Software.GetValue("message")
 
                     If myValue IsNot Nothing Then
                         sSettingsFile = CStr(myValue & "\" & My.Settings.DefaultXMLWorkspaceFile)
