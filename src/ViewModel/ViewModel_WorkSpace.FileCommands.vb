@@ -255,7 +255,7 @@ Namespace ViewModel
 
                 ' When deserialization yields Nothing, the library, ConfigLibraryName and
                 ' DataContext all stay unchanged.
-                BV_Konfiguration = CType(Class_Konfigurations.XmlDeserialize(dlg.FileName), Class_Konfigurations)
+                BV_Konfiguration = Class_Konfigurations.XmlDeserialize(dlg.FileName)
 
                 If BV_Konfiguration Is Nothing = False Then
 
