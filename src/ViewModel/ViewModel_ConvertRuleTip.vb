@@ -208,12 +208,12 @@ Namespace ViewModel
 
         Public Property AlternateTipAsComment As Boolean
             Get
-                Dim AlternateTipC = False
+                Dim AlternateTip = False
                 If ConvertRuleTip IsNot Nothing Then
-                    AlternateTipC = _ConvertRuleTip.AlternateTipAsComment
+                    AlternateTip = _ConvertRuleTip.AlternateTipAsComment
                 End If
 
-                Return AlternateTipC
+                Return AlternateTip
             End Get
             Set(value As Boolean)
                 _ConvertRuleTip.AlternateTipAsComment = value
@@ -554,18 +554,18 @@ Namespace ViewModel
         ''' be set.
         ''' </summary>
         Private Sub SubConvertTestID()
-            Dim checkConvertedTestIDs As New List(Of Class_TestTip)
+            Dim testIDsWithoutID As New List(Of Class_TestTip)
             For Each TestID In TestIDs
                 If TestID.ID IsNot Nothing Then
                     TestID.RenamedID = ConvertRuleTip.ConvertTipID(TestID.ID)
                 Else
                     ' Removal is deferred to a second loop because removing from the collection
                     ' inside For Each throws InvalidOperationException.
-                    checkConvertedTestIDs.Add(TestID)
+                    testIDsWithoutID.Add(TestID)
                 End If
             Next
 
-            For Each deleteItem In checkConvertedTestIDs
+            For Each deleteItem In testIDsWithoutID
                 TestIDs.Remove(deleteItem)
             Next
         End Sub
