@@ -36,16 +36,16 @@ Namespace ViewModel
         ''' </summary>
         Public Function Find_ByConvertRuleID(sID As String) As ViewModel_EquallyNamedConvertID
             Try
-                Dim VM_ECV As ViewModel_EquallyNamedConvertID = Nothing
-                For Each VM_ConvRuleInWorkspace In Me
+                Dim VM_Found As ViewModel_EquallyNamedConvertID = Nothing
+                For Each VM_EquallyNamedPair In Me
                     ' String.Equals compares ordinally and case-sensitively, and the loop stops at
                     ' the first match, so a later entry with the same Name is never returned.
-                    If String.Equals(VM_ConvRuleInWorkspace.VM_ConvertRuleInFileystem.Name, sID) Then
-                        VM_ECV = VM_ConvRuleInWorkspace
+                    If String.Equals(VM_EquallyNamedPair.VM_ConvertRuleInFileystem.Name, sID) Then
+                        VM_Found = VM_EquallyNamedPair
                         Exit For
                     End If
                 Next
-                Return VM_ECV
+                Return VM_Found
             Catch ex As Exception
                 MessageBox.Show(ex.Message, My.Resources.ID_34_Window_Header, MessageBoxButton.OK, MessageBoxImage.Exclamation)
             End Try
