@@ -59,7 +59,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As Boolean)
             MyBase.IsEditable = value
-            OnPropertyChanged(("IsEditable"))
+            OnPropertyChanged("IsEditable")
         End Set
     End Property
 
@@ -89,7 +89,7 @@ Public Class ViewModel_WorkspaceSettings
             If System.Windows.Application.Current.TryFindResource("AvalonThemeKey") IsNot Nothing Then
                 System.Windows.Application.Current.Resources("AvalonThemeKey") = value
             End If
-            OnPropertyChanged(("AvalonTheme"))
+            OnPropertyChanged("AvalonTheme")
         End Set
     End Property
 
@@ -105,7 +105,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As String)
             _WorkspaceSettings.Name = value
-            MyBase.OnPropertyChanged(("Name"))
+            MyBase.OnPropertyChanged("Name")
         End Set
     End Property
     <Browsable(False)>
@@ -129,7 +129,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As String)
             _WorkspaceSettings.PartProgram = value
-            MyBase.OnPropertyChanged(("PartProgram"))
+            MyBase.OnPropertyChanged("PartProgram")
         End Set
     End Property
     <LocCategory("WorkspaceSettings.LoadedFiles")>
@@ -142,7 +142,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As String)
             _WorkspaceSettings.ConfigLibraryName = value
-            MyBase.OnPropertyChanged(("ConfigLibraryName"))
+            MyBase.OnPropertyChanged("ConfigLibraryName")
         End Set
     End Property
 
@@ -154,7 +154,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As Boolean)
             _WorkspaceSettings.RenameIDs = value
-            MyBase.OnPropertyChanged(("RenameIDs"))
+            MyBase.OnPropertyChanged("RenameIDs")
         End Set
     End Property
     <LocCategory("WorkspaceSettings.ActiveConversions")>
@@ -165,7 +165,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As Boolean)
             _WorkspaceSettings.RenameProbeFiles = value
-            MyBase.OnPropertyChanged(("RenameProbeFiles"))
+            MyBase.OnPropertyChanged("RenameProbeFiles")
         End Set
     End Property
     <LocCategory("WorkspaceSettings.ActiveConversions")>
@@ -176,7 +176,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As Boolean)
             _WorkspaceSettings.RenameVirtualMachines = value
-            MyBase.OnPropertyChanged(("RenameVirtualMachines"))
+            MyBase.OnPropertyChanged("RenameVirtualMachines")
         End Set
     End Property
     <LocCategory("WorkspaceSettings.ActiveConversions")>
@@ -187,7 +187,7 @@ Public Class ViewModel_WorkspaceSettings
         End Get
         Set(value As Boolean)
             _WorkspaceSettings.RenameTipCommands = value
-            MyBase.OnPropertyChanged(("RenameTipCommands"))
+            MyBase.OnPropertyChanged("RenameTipCommands")
         End Set
     End Property
     <LocCategory("WorkspaceSettings.ActiveConversions")>
