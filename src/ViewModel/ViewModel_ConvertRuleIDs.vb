@@ -221,7 +221,7 @@ Namespace ViewModel
                 Dim result As ViewModel_ConvertRuleID
                 Dim item As ViewModel_ConvertRuleID
 
-                item = (Me(item_index))
+                item = Me(item_index)
                 result = Module_ConvertIDRule.Edit(item)
 
                 ' Edit returns Nothing when nothing was applied. Only a returned rule is pushed to
