@@ -85,9 +85,7 @@ Public Class ViewModel_DataProvider
                 ' The collection is bound to its own new workspace instance, not to the shared
                 ' ViewModel_WorkSpace.Workspace or to a caller's workspace.
                 Dim VM_WorkSpace As New ViewModel_WorkSpace
-                With VM_WorkSpace
-                    VM_RenameConfigurations = New ViewModel_RenameConfigurations(BussinessData.DataProvider.Get_Konfigurations, VM_WorkSpace)
-                End With
+                VM_RenameConfigurations = New ViewModel_RenameConfigurations(BussinessData.DataProvider.Get_Konfigurations, VM_WorkSpace)
 
                 ' Selection is set only when there is at least one item, since an empty collection
                 ' has no index 0.
