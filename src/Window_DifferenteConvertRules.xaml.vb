@@ -111,7 +111,7 @@ Public Class Window_DifferenteConvertRules
 
                 ' Any answer other than Yes keeps the window open.
                 Case ViewModel.ENUM_EXITFROMDIALOG.CANCEL
-                    If MessageBox.Show(DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction"), DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(My.Settings.SelectedLanguage, "DifferentNamesInWorkspaceAndFilesystem.Content"), MessageBoxButton.YesNo, MessageBoxImage.Question) <> MessageBoxResult.Yes Then
+                    If MessageBox.Show(Module_GlobalDeclarations.m_Res.Read_ResX(My.Settings.SelectedLanguage, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction"), Module_GlobalDeclarations.m_Res.Read_ResX(My.Settings.SelectedLanguage, "DifferentNamesInWorkspaceAndFilesystem.Content"), MessageBoxButton.YesNo, MessageBoxImage.Question) <> MessageBoxResult.Yes Then
                         e.Cancel = True
                     End If
 
@@ -168,15 +168,15 @@ Public Class Window_DifferenteConvertRules
 
             Dim LanguageOption = My.Settings.SelectedLanguage
 
-            Dim MainInstruction As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction")
-            Dim Content As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content")
+            Dim MainInstruction As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction")
+            Dim Content As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content")
 
-            Dim BT_OverWrite As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite")
-            Dim BT_MakeNewFile As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile")
+            Dim BT_OverWrite As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite")
+            Dim BT_MakeNewFile As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile")
 
-            Dim ShowDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
-            Dim HideDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
-            Dim ExpandedInfo As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo")
+            Dim ShowDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
+            Dim HideDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
+            Dim ExpandedInfo As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo")
 
             ' Strips the real extension length, e.g. "Rule_2.xml" minus ".xml" gives "Rule_2". The
             ' leading space keeps it apart from the instruction text it is appended to.
@@ -231,15 +231,15 @@ Public Class Window_DifferenteConvertRules
 
             Dim LanguageOption = My.Settings.SelectedLanguage
 
-            Dim MainInstruction As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction")
-            Dim Content As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content")
+            Dim MainInstruction As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction")
+            Dim Content As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content")
 
-            Dim BT_OverWrite As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite")
-            Dim BT_MakeNewFile As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile")
+            Dim BT_OverWrite As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite")
+            Dim BT_MakeNewFile As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile")
 
-            Dim ShowDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
-            Dim HideDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
-            Dim ExpandedInfo As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo")
+            Dim ShowDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
+            Dim HideDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
+            Dim ExpandedInfo As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo")
 
             l_TaskDialogOptions.AllowDialogCancellation = False
             l_TaskDialogOptions.Owner = Me
@@ -285,15 +285,15 @@ Public Class Window_DifferenteConvertRules
 
             Dim LanguageOption = My.Settings.SelectedLanguage
 
-            Dim MainInstruction As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction_FromFilesystem")
-            Dim Content As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content_FromFilesystem")
+            Dim MainInstruction As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.MainInstruction_FromFilesystem")
+            Dim Content As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.Content_FromFilesystem")
 
-            Dim BT_OverWrite As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite_FromFilesystem")
-            Dim BT_MakeNewFile As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile_FromFilesystem")
+            Dim BT_OverWrite As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_OverWrite_FromFilesystem")
+            Dim BT_MakeNewFile As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.BT_MakeNewFile_FromFilesystem")
 
-            Dim ShowDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
-            Dim HideDetails As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
-            Dim ExpandedInfo As String = DirectCast(Module_GlobalDeclarations.m_Res, Localization.StringRes).Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo_FromFilesystem")
+            Dim ShowDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ShowDetails")
+            Dim HideDetails As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.HideDetails")
+            Dim ExpandedInfo As String = Module_GlobalDeclarations.m_Res.Read_ResX(LanguageOption, "DifferentNamesInWorkspaceAndFilesystem.ExpandedInfo_FromFilesystem")
 
             l_TaskDialogOptions.AllowDialogCancellation = False
             l_TaskDialogOptions.Owner = Me

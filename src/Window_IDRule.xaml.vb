@@ -66,9 +66,9 @@ Public Class Window_IDRule
 
 
             Dim selectedLanguage As String = My.Settings.SelectedLanguage
-            MenuItem_File.Header = CType(m_Res, PCDMIS_RenameTool.Localization.StringRes).Read_ResX(selectedLanguage, 68400) 'Datei
-            MenuItem_Open.Header = CType(m_Res, PCDMIS_RenameTool.Localization.StringRes).Read_ResX(selectedLanguage, 68472) 'Öffnen
-            MenuItem_SaveAs.Header = CType(m_Res, PCDMIS_RenameTool.Localization.StringRes).Read_ResX(selectedLanguage, 68544) 'Speichern unter
+            MenuItem_File.Header = m_Res.Read_ResX(selectedLanguage, 68400) 'Datei
+            MenuItem_Open.Header = m_Res.Read_ResX(selectedLanguage, 68472) 'Öffnen
+            MenuItem_SaveAs.Header = m_Res.Read_ResX(selectedLanguage, 68544) 'Speichern unter
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "68620", MessageBoxButton.OK, MessageBoxImage.Exclamation)

@@ -32,7 +32,7 @@ Public Class Window_SelectConvertRuleID
 
             ' The tab title ends with the name of the rule found in the file system. The name is
             ' appended directly after the quoted ID.
-            Me.LayoutDocument_ConvertIDRule.Title = i_VM_Workspace.Localize.Title.Konvertierungsregel & CStr(" 'ID'") & _VM_Workspace.VM_EquallyNamedConvertID.VM_ConvertRuleInFileystem.Name
+            Me.LayoutDocument_ConvertIDRule.Title = i_VM_Workspace.Localize.Title.Konvertierungsregel & " 'ID'" & _VM_Workspace.VM_EquallyNamedConvertID.VM_ConvertRuleInFileystem.Name
 
             ' Index 0 holds the file-system rule, so the first workspace rule is index 1; it is
             ' selected only when at least one exists.
