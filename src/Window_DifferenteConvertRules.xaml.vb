@@ -50,14 +50,13 @@ Public Class Window_DifferenteConvertRules
     Private Sub Window_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Try
 
-            Dim l_ExitFromDialog As ViewModel.ENUM_EXITFROMDIALOG = Me.ExitFromDialog
             Dim l_TaskDialogResult As TaskDialogResult
             Dim l_ReturnValue As TaskDialogSimpleResult
             Dim l_ButtonResultValue As Nullable(Of Integer)
-            Dim check As BussinessData.ENUM_TARGET_PCDCOMMAND
+            Dim l_TargetCommand As BussinessData.ENUM_TARGET_PCDCOMMAND
             Dim name As String
 
-            Select Case l_ExitFromDialog
+            Select Case Me.ExitFromDialog
                 Case ViewModel.ENUM_EXITFROMDIALOG.BUTTON_APPLY_CONVERTRULE_WORKSPACE
                     l_TaskDialogResult = OpenTaskDialog_KeepConvertRuleFromWorkspace(i_VM_Workspace)
                     l_ButtonResultValue = l_TaskDialogResult.CommandButtonResult
@@ -71,9 +70,9 @@ Public Class Window_DifferenteConvertRules
                         Trace.WriteLine(l_ReturnValue.ToString)
                         ' Captures the target command before CurrentConvertRule is replaced, then
                         ' writes it onto the chosen rule.
-                        check = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
+                        l_TargetCommand = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
                         i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID
-                        i_VM_Workspace.CurrentConvertRule.TargetCommand = check
+                        i_VM_Workspace.CurrentConvertRule.TargetCommand = l_TargetCommand
                     Else
                         l_ReturnValue = l_TaskDialogResult.Result
                         Trace.WriteLine(l_ReturnValue.ToString)
@@ -95,9 +94,9 @@ Public Class Window_DifferenteConvertRules
                             ' The target command always comes from rule two, even though rule one
                             ' becomes the current rule. Read it before CurrentConvertRule is
                             ' reassigned.
-                            check = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
+                            l_TargetCommand = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
                             i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleOne.ConvertRuleForID
-                            i_VM_Workspace.CurrentConvertRule.TargetCommand = check
+                            i_VM_Workspace.CurrentConvertRule.TargetCommand = l_TargetCommand
                         Else
                             l_ReturnValue = l_TaskDialogResult.Result
                             Trace.WriteLine(l_ReturnValue.ToString)
@@ -332,14 +331,14 @@ Public Class Window_DifferenteConvertRules
         Dim result As Boolean = False
 
         Try
-            Dim l_ConvertRule As ViewModel.ViewModel_Differenzen = TryCast(callbackData, ViewModel.ViewModel_Differenzen)
+            Dim l_Differenzen As ViewModel.ViewModel_Differenzen = TryCast(callbackData, ViewModel.ViewModel_Differenzen)
 
             ' Only VerificationClicked is handled, and only with a trace line. Every other
             ' notification is ignored.
             Select Case args.Notification
                 Case VistaTaskDialogNotification.VerificationClicked
 
-                    If l_ConvertRule IsNot Nothing Then
+                    If l_Differenzen IsNot Nothing Then
                         Trace.WriteLine("TaskDialogCallback_DifferentNames: Event source ")
                     End If
 

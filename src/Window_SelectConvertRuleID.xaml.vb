@@ -138,9 +138,9 @@ Public Class Window_SelectConvertRuleID
                     ' Index 0 keeps the file-system rule (rule one) with the target command of the
                     ' workspace rule; any other answer keeps this window open.
                     If result.CommandButtonResult = 0 Then
-                        Dim check As BussinessData.ENUM_TARGET_PCDCOMMAND = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
+                        Dim workspaceTargetCommand As BussinessData.ENUM_TARGET_PCDCOMMAND = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleTwo.ConvertRuleForID.TargetCommand
                         i_VM_Workspace.CurrentConvertRule = i_VM_Workspace.VM_Differenzen.VM_CompareTwoConvertRules.VM_ConvertRuleOne.ConvertRuleForID
-                        i_VM_Workspace.CurrentConvertRule.TargetCommand = check
+                        i_VM_Workspace.CurrentConvertRule.TargetCommand = workspaceTargetCommand
                     Else
                         e.Cancel = True
                     End If
