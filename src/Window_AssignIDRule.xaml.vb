@@ -34,7 +34,7 @@ Public Class Window_AssignIDRule
     End Sub
 
     'BUTTONS
-    Private Sub Window_EditConfiguration_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub Window_AssignIDRule_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Try
             Select Case ExitFromDialog
                 Case ENUM_EXITFROMDIALOG.CLOSER
